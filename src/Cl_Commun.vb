@@ -45,7 +45,6 @@ Public Class Cl_Commun
             Return True
         End Get
     End Property
-    Public Shared titre_version_demo As String = ""
 #End Region
 
 #Region "Titre de la fenêtre"
@@ -57,10 +56,6 @@ Public Class Cl_Commun
 
 #Region "Fichiers de configuration"
     Public Shared ReadOnly nom_fichier_configuration As String = "dranedor.ini"
-    ''' <summary>
-    ''' Only the file name is fixed; the full path starts empty.
-    ''' </summary>
-    Public Shared chemin_fichier_configuration As String = ""
 #End Region
 
 #Region "Appareil photo"
@@ -112,69 +107,7 @@ Public Class Cl_Commun
     Public Shared ReadOnly delai_restart_service_wia As Integer = 5
 #End Region
 
-#Region "Paramètres utilisateur"
-    ''' <summary>
-    ''' Indique si l'utilisateur a activé le défilement automatique ou non (sauvegarder dans le fichier de config)
-    ''' </summary>
-    Public Shared defilement_auto As Boolean = False
-    ''' <summary>
-    ''' Indique le temps du défilement automatique (sauvegarder dans le fichier de config)
-    ''' </summary>
-    Public Shared temps_defilement_auto As Integer = 2
-
-    ''' <summary>
-    ''' Indique la qualité de la photo (1 à 100) lors de la prise
-    ''' </summary>
-    Public Shared qualite_photo As Integer = 100
-
-    Public Shared qualite_photo_reduit As Integer = 25
-
-    ''' <summary>
-    ''' Indique la valeur de la rotation de la photo
-    ''' </summary>
-    Public Shared rotation_photo As Integer = 0
-
-    ''' <summary>
-    ''' Indique le nombre d'élèves précédents à afficher en gris
-    ''' </summary>
-    Public Shared nb_eleves_precedents As Integer = 1
-
-    ''' <summary>
-    ''' Indique le nombre d'élèves suivants à afficher en gris
-    ''' </summary>
-    Public Shared nb_eleves_suivants As Integer = 1
-
-    ''' <summary>
-    ''' Indique si l'utilisateur veut que les photos du complément de liste soit supprimées dès le démarrage de l'application
-    ''' </summary>
-    Public Shared supprimer_photos_complement As Boolean = False
-
-    ''' <summary>
-    ''' Indique le niveau de luminosité des photos
-    ''' </summary>
-    Public Shared luminosite_photos As Single = 0.0F
-
-    Public Shared impression_portrait As Boolean = True
-
-    ''' <summary>
-    ''' Indique le nombre de photos par élève
-    ''' </summary>
-    Public Shared nb_photos_par_eleve As Integer = 1
-
-    ''' <summary>
-    ''' Indique si l'utilisateur veut avoir que le choix final pour chaque élève
-    ''' </summary>
-    Public Shared supprimer_autres_photos_que_choix As Boolean = False
-
-    Public Shared jouer_son_quand_change_eleve_auto As Boolean = False
-
-    Public Shared afficher_histogramme As Boolean = False
-#End Region
-
 #Region "Police utilisée pour les listes"
-    Public Shared police_listes As String = "Arial"
-    Public Shared taille_polices_listes As Integer = 5
-    Public Shared espace_entre_labels_nom_prenom As Integer = 20
     Public Shared espace_entre_photos_eleve As Integer = 10
 #End Region
 

@@ -4,11 +4,11 @@ Imports System.Drawing.Image
 Imports System.Drawing.Printing
 Imports System.IO
 Imports System.Threading
-Imports CalrovioCommun
+Imports TrombinoCommun
 Imports System.Runtime.InteropServices
 
 Partial Public Class Form_principale
-    Inherits CalrovioCommun.Form_principale
+    Inherits TrombinoCommun.Form_principale
 
     Private Sub detecter_appareil_complement()
         Try
@@ -128,13 +128,13 @@ Partial Public Class Form_principale
                         afficher_photos_eleve(eleve)
 
                         'export permanent
-                        If CalrovioCommun.Cl_Specifique.licence_appartient_groupe(CalrovioCommun.Cl_Specifique.groupes.DRAREVEX) Then
+                        If TrombinoCommun.Cl_Specifique.licence_appartient_groupe(TrombinoCommun.Cl_Specifique.groupes.DRAREVEX) Then
                             ' Cross-thread checks are switched off only for the length of this one
                             ' export call and switched back on straight after.
                             Control.CheckForIllegalCrossThreadCalls = False
                             ' Both combos must have a selected value, otherwise ToString throws
                             ' and the Catch below reports the error. frm_export_permanent is the
-                            ' form last created by exporter_photos_obnonex_ecole.
+                            ' form last created by exporter_photos_image92_ecole.
                             frm_export_permanent.exporter_photos_format(Cl_Commun.format_export_permanent, Cl_InfosApplication.repertoire_en_cours & Cl_InfosApplication.repertoire_photos_export_permanent, True, lst_eleves.SelectedValue.ToString(), lst_classes.SelectedValue.ToString(), Cl_Commun.creer_sous_repertoire_export_permanent, True)
                             Control.CheckForIllegalCrossThreadCalls = True
                         End If
@@ -161,7 +161,7 @@ Partial Public Class Form_principale
         End Try
     End Sub
 
-    Private Sub imprimer_calrovioscope_classes()
+    Private Sub imprimer_trombinoscope_classes()
         Try
             If Cl_Commun.base_eleve Is Nothing Then
                 'aucune BDD chargee
@@ -184,7 +184,7 @@ Partial Public Class Form_principale
                     ' BeginInvoke runs the print on a thread-pool thread, so this method returns
                     ' straight away. The Boolean picks normal photos (True) or reduced photos
                     ' (False).
-                    Dim i_thread_imprime As New delegate_type_imprime(AddressOf imprimer_calrovioscope_classe_thread)
+                    Dim i_thread_imprime As New delegate_type_imprime(AddressOf imprimer_trombinoscope_classe_thread)
 
                     'si photos dans BDD 1 et BDD 2, propose de choisir un format : maximal / reduit
                     If Cl_Fonctions.existe_photos_normales("", "", Nothing, "") Then
@@ -217,7 +217,7 @@ Partial Public Class Form_principale
         End Try
     End Sub
 
-    Private Sub imprimer_calrovioscope_classe()
+    Private Sub imprimer_trombinoscope_classe()
         Try
             If Cl_Commun.base_eleve Is Nothing Then
                 'aucune BDD chargee
@@ -235,7 +235,7 @@ Partial Public Class Form_principale
                     ' lands in the Catch.
                     liste_classes.Add(lst_classes.SelectedValue.ToString)
 
-                    Dim i_thread_imprime As New delegate_type_imprime(AddressOf imprimer_calrovioscope_classe_thread)
+                    Dim i_thread_imprime As New delegate_type_imprime(AddressOf imprimer_trombinoscope_classe_thread)
 
                     'si photos dans BDD 1 et BDD 2, propose de choisir un format : maximal / reduit
                     If Cl_Fonctions.existe_photos_normales(lst_classes.SelectedValue.ToString, "", Nothing, "") Then
@@ -263,7 +263,7 @@ Partial Public Class Form_principale
         End Try
     End Sub
 
-    Private Sub imprimer_calrovioscope_global()
+    Private Sub imprimer_trombinoscope_global()
         Try
             If Cl_Commun.base_eleve Is Nothing Then
                 'aucune BDD chargee 
@@ -275,7 +275,7 @@ Partial Public Class Form_principale
                     'panel déjà ouvert, fenêtre déjà lancée
                     Cl_Fonctions.affiche_information(Cl_Commun.langue.get_texte("calrovioscopeDejaOuvert"), "imprimer_calrovioscope", Me.Name)
                 Else
-                    Dim frm_calrovioscope_general As New Form_calrovioscope_general(Me)
+                    Dim frm_calrovioscope_general As New Form_trombinoscope_general(Me)
                     frm_calrovioscope_general.ShowDialog()
                 End If
             End If
@@ -455,7 +455,7 @@ Partial Public Class Form_principale
         End Try
     End Sub
 
-    Private Sub exporter_photos_obnonex_ecole()
+    Private Sub exporter_photos_image92_ecole()
         Try
             Dim code_ecole As String = String.Empty
 

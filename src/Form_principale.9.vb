@@ -12,8 +12,6 @@ Partial Public Class Form_principale
 #End Region
 
 #Region "Contrôles"
-    Friend WithEvents btn_export_obnonex_ecole As Button
-    Friend WithEvents btn_export_obnonex_labo As Button
 #End Region
 
     ''' <summary>
@@ -146,11 +144,11 @@ Partial Public Class Form_principale
                 'Licence
                 If Cl_Specifique.licence_appartient_groupe(Cl_Specifique.groupes.exp_edt_us) Then
                     btn_frere_soeur.Visible = True
-                    btn_export_obnonex_ecole.Visible = True
-                    btn_export_obnonex_labo.Visible = True
+                    btn_export_image92_ecole.Visible = True
+                    btn_export_image92_labo.Visible = True
                     Dim ToolTip As New ToolTip()
-                    ToolTip.SetToolTip(btn_export_obnonex_ecole, "Export alphanumérique sans classe, alphanumérique avec classe et numero gestion élève")
-                    ToolTip.SetToolTip(btn_export_obnonex_labo, "Export classe-nom prénom")
+                    ToolTip.SetToolTip(btn_export_image92_ecole, "Export alphanumérique sans classe, alphanumérique avec classe et numero gestion élève")
+                    ToolTip.SetToolTip(btn_export_image92_labo, "Export classe-nom prénom")
                 End If
                 'FinLicence
                 Me.remplir_informations_titre()
@@ -204,8 +202,8 @@ Partial Public Class Form_principale
                 Cl_Commun.base_eleve = Nothing
                 Cl_InfosApplication.repertoire_en_cours = Nothing
             End If
-            btn_export_obnonex_ecole.Visible = False
-            btn_export_obnonex_labo.Visible = False
+            btn_export_image92_ecole.Visible = False
+            btn_export_image92_labo.Visible = False
             'Initialisation des classes listées comme étant traitées ou non
             classes_photos_commencees = New List(Of String)
             classes_photos_finies = New List(Of String)

@@ -28,7 +28,7 @@ Public Class Form_raccourcis_clavier
             charger_libelles()
             charger_raccourcis()
         Catch ex As Exception
-            Call TrombinoCommun.Cl_Fonctions.affiche_erreur(TrombinoCommun.Cl_Commun.langue.texte("erreurChargementFenetre"), ex.Message, "charger_formulaire", Me.Name, True)
+            Call TrombinoCommun.Cl_Fonctions.affiche_erreur(TrombinoCommun.Cl_Commun.langue.get_texte("erreurChargementFenetre"), ex.Message, "charger_formulaire", Me.Name, True)
         End Try
     End Sub
 
@@ -37,10 +37,10 @@ Public Class Form_raccourcis_clavier
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub charger_libelles()
-        lbl_titre.Text = TrombinoCommun.Cl_Commun.langue.texte("titreRaccourcisClavier")
-        lbl_explications.Text = TrombinoCommun.Cl_Commun.langue.texte("explicationsRaccourcisClavier")
-        Me.Text = TrombinoCommun.Cl_Commun.langue.texte("titreRaccourcisClavier")
-        btn_fermer.Texte = TrombinoCommun.Cl_Commun.langue.texte("fermer")
+        lbl_titre.Text = TrombinoCommun.Cl_Commun.langue.get_texte("titreRaccourcisClavier")
+        lbl_explications.Text = TrombinoCommun.Cl_Commun.langue.get_texte("explicationsRaccourcisClavier")
+        Me.Text = TrombinoCommun.Cl_Commun.langue.get_texte("titreRaccourcisClavier")
+        btn_fermer.Texte = TrombinoCommun.Cl_Commun.langue.get_texte("fermer")
     End Sub
 
     ''' <summary>
@@ -55,20 +55,20 @@ Public Class Form_raccourcis_clavier
             lbl_raccourcis.Text = String.Empty
             ' Menu captions are reused as they stand: every "&" mnemonic marker and the "..."
             ' ellipsis are stripped. A literal ampersand written as "&&" is stripped as well.
-            lbl_raccourcis.Text &= "Ctrl+O : " & TrombinoCommun.Cl_Commun.langue.texte("menuFichierOuvrir").Replace("&", "").Replace("...", "") & Environment.NewLine
-            lbl_raccourcis.Text &= "Ctrl+I : " & TrombinoCommun.Cl_Commun.langue.texte("menuFichierImporter").Replace("&", "").Replace("...", "") & Environment.NewLine
-            lbl_raccourcis.Text &= "Ctrl+N : " & TrombinoCommun.Cl_Commun.langue.texte("menuFichierNouveau").Replace("&", "").Replace("...", "") & Environment.NewLine
-            lbl_raccourcis.Text &= "Ctrl+F : " & TrombinoCommun.Cl_Commun.langue.texte("rechercherEleve").Replace("&", "").Replace("...", "") & Environment.NewLine
+            lbl_raccourcis.Text &= "Ctrl+O : " & TrombinoCommun.Cl_Commun.langue.get_texte("menuFichierOuvrir").Replace("&", "").Replace("...", "") & Environment.NewLine
+            lbl_raccourcis.Text &= "Ctrl+I : " & TrombinoCommun.Cl_Commun.langue.get_texte("menuFichierImporter").Replace("&", "").Replace("...", "") & Environment.NewLine
+            lbl_raccourcis.Text &= "Ctrl+N : " & TrombinoCommun.Cl_Commun.langue.get_texte("menuFichierNouveau").Replace("&", "").Replace("...", "") & Environment.NewLine
+            lbl_raccourcis.Text &= "Ctrl+F : " & TrombinoCommun.Cl_Commun.langue.get_texte("rechercherEleve").Replace("&", "").Replace("...", "") & Environment.NewLine
             ' The key names come from the language file too. Button captions carry "<" or ">"
             ' arrows, which are removed here.
-            lbl_raccourcis.Text &= TrombinoCommun.Cl_Commun.langue.texte("pageHaut") & " : " & TrombinoCommun.Cl_Commun.langue.texte("btnElevePrecedent").Replace(">", "").Replace("<", "") & Environment.NewLine
-            lbl_raccourcis.Text &= TrombinoCommun.Cl_Commun.langue.texte("pageBas") & " : " & TrombinoCommun.Cl_Commun.langue.texte("btnEleveSuivante").Replace(">", "").Replace("<", "") & Environment.NewLine
-            lbl_raccourcis.Text &= TrombinoCommun.Cl_Commun.langue.texte("supprDel") & " : " & TrombinoCommun.Cl_Commun.langue.texte("menuPhotosSupprimerPhoto").Replace("&", "").Replace("...", "") & Environment.NewLine
+            lbl_raccourcis.Text &= TrombinoCommun.Cl_Commun.langue.get_texte("pageHaut") & " : " & TrombinoCommun.Cl_Commun.langue.get_texte("btnElevePrecedent").Replace(">", "").Replace("<", "") & Environment.NewLine
+            lbl_raccourcis.Text &= TrombinoCommun.Cl_Commun.langue.get_texte("pageBas") & " : " & TrombinoCommun.Cl_Commun.langue.get_texte("btnEleveSuivante").Replace(">", "").Replace("<", "") & Environment.NewLine
+            lbl_raccourcis.Text &= TrombinoCommun.Cl_Commun.langue.get_texte("supprDel") & " : " & TrombinoCommun.Cl_Commun.langue.get_texte("menuPhotosSupprimerPhoto").Replace("&", "").Replace("...", "") & Environment.NewLine
             ' This caption is shown unchanged, with nothing stripped.
-            lbl_raccourcis.Text &= "F8 : " & TrombinoCommun.Cl_Commun.langue.texte("menuClicPhotoEleveAbsent") & Environment.NewLine
-            lbl_raccourcis.Text &= "Ctrl+T : " & TrombinoCommun.Cl_Commun.langue.texte("menuEleveImprimerTrombiClasse").Replace("&", "").Replace("...", "") & Environment.NewLine
+            lbl_raccourcis.Text &= "F8 : " & TrombinoCommun.Cl_Commun.langue.get_texte("menuClicPhotoEleveAbsent") & Environment.NewLine
+            lbl_raccourcis.Text &= "Ctrl+T : " & TrombinoCommun.Cl_Commun.langue.get_texte("menuEleveImprimerTrombiClasse").Replace("&", "").Replace("...", "") & Environment.NewLine
         Catch ex As Exception
-            Call TrombinoCommun.Cl_Fonctions.affiche_erreur(TrombinoCommun.Cl_Commun.langue.texte("erreurChargementListeRaccourcis"), ex.Message, "charger_raccourcis", Me.Name, True)
+            Call TrombinoCommun.Cl_Fonctions.affiche_erreur(TrombinoCommun.Cl_Commun.langue.get_texte("erreurChargementListeRaccourcis"), ex.Message, "charger_raccourcis", Me.Name, True)
         End Try
     End Sub
 
@@ -80,7 +80,7 @@ Public Class Form_raccourcis_clavier
         Try
             Me.Close()
         Catch ex As Exception
-            Call TrombinoCommun.Cl_Fonctions.affiche_erreur(TrombinoCommun.Cl_Commun.langue.texte("erreurFermetureFenetre"), ex.Message, "fermer", Me.Name, True)
+            Call TrombinoCommun.Cl_Fonctions.affiche_erreur(TrombinoCommun.Cl_Commun.langue.get_texte("erreurFermetureFenetre"), ex.Message, "fermer", Me.Name, True)
         End Try
     End Sub
 
@@ -106,7 +106,7 @@ Public Class Form_raccourcis_clavier
                 fermer()
             End If
         Catch ex As Exception
-            Call TrombinoCommun.Cl_Fonctions.affiche_erreur(TrombinoCommun.Cl_Commun.langue.texte("erreurAccesToucheRaccourci"), ex.Message, "touches_raccourci", Me.Name, True)
+            Call TrombinoCommun.Cl_Fonctions.affiche_erreur(TrombinoCommun.Cl_Commun.langue.get_texte("erreurAccesToucheRaccourci"), ex.Message, "touches_raccourci", Me.Name, True)
         End Try
     End Sub
 
