@@ -166,7 +166,7 @@ Public Class Form_histogramme
                 Next
             Else
                 ' Disposing releases the file, which a Bitmap loaded from a path keeps open.
-                Using pic As New Bitmap(chemin_photo)
+                Using pic As New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(chemin_photo)))
                     hst_vals = get_donnees_histogramme(pic)
                 End Using
             End If

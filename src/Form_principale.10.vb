@@ -20,7 +20,7 @@ Partial Public Class Form_principale
     Private Function get_img_rotation_photo_eleve(img_photo_eleve As PictureBox, chemin_photo_eleve As String, rotation_gauche As Boolean) As PictureBox
         Try
             'charge l'image stockée en flux binaire
-            Dim bm As New MemoryStream(File.ReadAllBytes(repertoire_images & IIf(rotation_gauche, nom_img_rotation_gauche, nom_img_rotation_droite)))
+            Dim bm As New MemoryStream(File.ReadAllBytes(Application.StartupPath & repertoire_images & IIf(rotation_gauche, nom_img_rotation_gauche, nom_img_rotation_droite)))
 
             Dim img_rotation_photo_eleve As New PictureBox
             img_rotation_photo_eleve.Name = "img_rotation_" & IIf(rotation_gauche, "gauche", "droite")
@@ -63,7 +63,7 @@ Partial Public Class Form_principale
     Private Function get_img_meilleure_photo_eleve(img_photo_eleve As PictureBox, index_photo As Integer) As PictureBox
         Try
             'charge l'image stockée en flux binaire
-            Dim bm As New MemoryStream(File.ReadAllBytes(repertoire_images & nom_img_choix_photo))
+            Dim bm As New MemoryStream(File.ReadAllBytes(Application.StartupPath & repertoire_images & nom_img_choix_photo))
 
             Dim img_meilleure_photo_eleve As New PictureBox
             img_meilleure_photo_eleve.Name = "img_meilleure"
@@ -100,7 +100,7 @@ Partial Public Class Form_principale
     Private Function get_img_supprimer_photo_eleve(img_photo_eleve As PictureBox, chemin_photo_eleve As String, index_photo As Integer) As PictureBox
         Try
             'charge l'image stockée en flux binaire
-            Dim bm As New MemoryStream(File.ReadAllBytes(repertoire_images & nom_img_supprimer))
+            Dim bm As New MemoryStream(File.ReadAllBytes(Application.StartupPath & repertoire_images & nom_img_supprimer))
 
             Dim img_supprimer_photo_eleve As New PictureBox
             img_supprimer_photo_eleve.Name = "img_supprimer"
@@ -136,7 +136,7 @@ Partial Public Class Form_principale
     Private Function get_img_histogramme_photo_eleve(img_photo_eleve As PictureBox, chemin_photo_eleve As String) As PictureBox
         Try
             'charge l'image stockée en flux binaire
-            Dim bm As New MemoryStream(File.ReadAllBytes(repertoire_images & nom_img_histogramme))
+            Dim bm As New MemoryStream(File.ReadAllBytes(Application.StartupPath & repertoire_images & nom_img_histogramme))
 
             Dim img_histogramme_photo_eleve As New PictureBox
             img_histogramme_photo_eleve.Name = "img_histogramme"
@@ -307,7 +307,7 @@ Partial Public Class Form_principale
         Try
             ' A Bitmap built from a path keeps the file open until it is disposed. It is disposed
             ' before the FileStream below recreates the same path.
-            Dim bmp_img As New Bitmap(chemin_photo)
+            Dim bmp_img As New Bitmap(New MemoryStream(File.ReadAllBytes(chemin_photo)))
             Dim bmp_img_source As Bitmap
             Dim grp_img As Graphics
             Dim h As Integer = bmp_img.Height

@@ -16,7 +16,7 @@ Partial Public Class Form_principale
         Try
             If File.Exists(chemin_photo) Then
                 Logger.info(Me.Name, "modifier_photo", "chemin_photo=" & chemin_photo, Logger.TypeLog.INFO)
-                Dim bm As Bitmap = New System.Drawing.Bitmap(chemin_photo)
+                Dim bm As Bitmap = New System.Drawing.Bitmap(New MemoryStream(File.ReadAllBytes(chemin_photo)))
 
                 Dim bm_final As Bitmap
                 ' qualite is both the scale percentage and the JPEG quality. For example,
@@ -41,6 +41,8 @@ Partial Public Class Form_principale
 
                 ' Drawing onto a new Bitmap carries no metadata, so the source's property items
                 ' are copied over one by one.
+                ' libgdiplus (Mono) cannot set property items: the photo is then saved without its metadata.
+                Try
                 For Each propItem As System.Drawing.Imaging.PropertyItem In bm.PropertyItems
                     bm_final.SetPropertyItem(propItem)
                 Next
@@ -69,6 +71,8 @@ Partial Public Class Form_principale
                     propertyItem.Value = tb_bytes
                     bm_final.SetPropertyItem(propertyItem)
                 End If
+                Catch ex_metadonnees As NotSupportedException
+                End Try
 
                 ' bm must be disposed before the FileStream opens. GDI+ keeps the source file
                 ' locked while the Bitmap lives, and FileMode.Create truncates that same file.

@@ -556,7 +556,7 @@ Partial Public Class Form_principale
                         'On définit le curseur en forme de main
                         img_photo_classe.Cursor = Cursors.Hand
                         'On charge l'image de la loupe
-                        Dim flux_loupe As New IO.MemoryStream(System.IO.File.ReadAllBytes(Cl_Fonctions.repertoire_images & Cl_Commun.nom_img_loupe))
+                        Dim flux_loupe As New IO.MemoryStream(System.IO.File.ReadAllBytes(Application.StartupPath & Cl_Fonctions.repertoire_images & Cl_Commun.nom_img_loupe))
                         'on charge le flux de l'image dans le gestionnaire de photos (propriétés à droite sous visaul studio)
                         img_loupe_photo_classe.Image = System.Drawing.Image.FromStream(flux_loupe, True, False)
                         'on place l'image en bas a droite de img_photo_classe

@@ -142,14 +142,17 @@ Namespace Global.TrombinoCommun
 
 #Region "Photos"
         ''' <summary>
-        ''' Chemin d'une photo de l'élève
+        ''' Chemin d'une photo de l'élève : [base]\photos\[numero]-[index]_[type].jpg (un index inférieur à 1 désigne la photo 1)
         ''' </summary>
         Public Function get_chemin_photo(ByVal type_photo As Cl_Commun.TypePhoto, ByVal index_photo As Integer) As String
-            Throw New NotImplementedException("Photos of a pupil: display, delete, absent, best photo, rotate, zoom, histogram, class photo, folder import, photo export")
+            Return Cl_InfosApplication.repertoire_en_cours & Cl_Commun.repertoire_photos & numero & "-" & Math.Max(index_photo, 1) & Cl_Fonctions.get_nom_type_photo(type_photo) & Cl_Commun.extension_photos
         End Function
 
+        ''' <summary>
+        ''' Chemin de la photo de la classe de l'élève : [base]\photos\classes\[classe]_[type].jpg
+        ''' </summary>
         Public Function get_chemin_photo_classe(ByVal type_photo As Cl_Commun.TypePhoto) As String
-            Throw New NotImplementedException("Photos of a pupil: display, delete, absent, best photo, rotate, zoom, histogram, class photo, folder import, photo export")
+            Return Cl_InfosApplication.repertoire_en_cours & Cl_Commun.repertoire_photos & Cl_Commun.sous_repertoire_photos_classes & Cl_Fonctions.enlever_caracteres_speciaux(classe) & Cl_Fonctions.get_nom_type_photo(type_photo) & Cl_Commun.extension_photos
         End Function
 
         Public ReadOnly Property repertoire_photo_nominative As String
@@ -162,24 +165,59 @@ Namespace Global.TrombinoCommun
             Throw New NotImplementedException("Licence-group jobs: complete and joined, tested behind the check")
         End Function
 
+        ''' <summary>
+        ''' Nombre de fichiers photo de ce type de l'élève
+        ''' </summary>
         Public Function get_nb_photos(ByVal type_photo As Cl_Commun.TypePhoto) As Integer
-            Throw New NotImplementedException("Photos of a pupil: display, delete, absent, best photo, rotate, zoom, histogram, class photo, folder import, photo export")
+            Return get_toutes_photos(type_photo).Count
         End Function
 
         Public Function photo_existe(ByVal index_photo As Integer, ByVal type_photo As Cl_Commun.TypePhoto) As Boolean
-            Throw New NotImplementedException("Photos of a pupil: display, delete, absent, best photo, rotate, zoom, histogram, class photo, folder import, photo export")
+            Return IO.File.Exists(get_chemin_photo(type_photo, index_photo))
         End Function
 
+        ''' <summary>
+        ''' Fichiers photo (FileInfo) de ce type de l'élève, par index croissant
+        ''' </summary>
         Public Function get_toutes_photos(ByVal type_photo As Cl_Commun.TypePhoto) As ArrayList
-            Throw New NotImplementedException("Photos of a pupil: display, delete, absent, best photo, rotate, zoom, histogram, class photo, folder import, photo export")
+            Dim suffixe As String = Cl_Fonctions.get_nom_type_photo(type_photo) & Cl_Commun.extension_photos
+            Dim photos As New List(Of IO.FileInfo)
+            Dim repertoire As String = Cl_InfosApplication.repertoire_en_cours & Cl_Commun.repertoire_photos
+            If IO.Directory.Exists(repertoire) Then
+                For Each fichier As IO.FileInfo In New IO.DirectoryInfo(repertoire).GetFiles(numero & "-*" & suffixe)
+                    ' Le nom doit être exactement [numero]-[index][suffixe] : écarte les numéros qui commencent par celui-ci
+                    If String.Compare(fichier.Name, numero & "-" & Cl_Fonctions.get_index_photo(fichier.Name) & suffixe, True) = 0 Then
+                        photos.Add(fichier)
+                    End If
+                Next
+            End If
+            Return New ArrayList(photos.OrderBy(Function(f) Cl_Fonctions.get_index_photo(f.Name)).ToList())
         End Function
 
+        ''' <summary>
+        ''' Supprime tous les fichiers photo de ce type de l'élève
+        ''' </summary>
         Public Sub supprimer_photos(ByVal type_photo As Cl_Commun.TypePhoto)
-            Throw New NotImplementedException("Photos of a pupil: display, delete, absent, best photo, rotate, zoom, histogram, class photo, folder import, photo export")
+            For Each fichier As IO.FileInfo In get_toutes_photos(type_photo)
+                fichier.Delete()
+            Next
         End Sub
 
+        ''' <summary>
+        ''' Renomme les fichiers photo de l'élève (son ancien numéro) au numéro de nouvel_eleve
+        ''' </summary>
         Public Sub renommer_photos(ByVal nouvel_eleve As Cl_Eleve)
-            Throw New NotImplementedException("Photos of a pupil: display, delete, absent, best photo, rotate, zoom, histogram, class photo, folder import, photo export")
+            If nouvel_eleve.numero = numero Then
+                Return
+            End If
+            For Each type_photo As Cl_Commun.TypePhoto In {Cl_Commun.TypePhoto.NORMALE, Cl_Commun.TypePhoto.REDUITE, Cl_Commun.TypePhoto.MINIATURE, Cl_Commun.TypePhoto.EXTERNE}
+                For Each fichier As IO.FileInfo In get_toutes_photos(type_photo)
+                    Dim destination As String = nouvel_eleve.get_chemin_photo(type_photo, Cl_Fonctions.get_index_photo(fichier.Name))
+                    If Not IO.File.Exists(destination) Then
+                        fichier.MoveTo(destination)
+                    End If
+                Next
+            Next
         End Sub
 #End Region
 
