@@ -1,0 +1,71 @@
+''' <summary>
+''' Préparation commune des tests : l'état partagé du programme tel que Form_principale le met en place
+''' </summary>
+Public Module Outils
+
+    ''' <summary>
+    ''' Dossier temporaire propre au test
+    ''' </summary>
+    Public Function nouveau_repertoire() As String
+        Dim chemin As String = Path.Combine(Path.GetTempPath(), "dranedor-tests", Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(chemin)
+        Return chemin
+    End Function
+
+    ''' <summary>
+    ''' Informations de l'application et chemin d'un fichier ini neuf (pas encore écrit)
+    ''' </summary>
+    Public Function nouvelle_configuration() As String
+        TrombinoCommun.Cl_Commun.infos_application = New DraneDor.Cl_Commun
+        TrombinoCommun.Cl_Commun.chemin_fichier_configuration = Path.Combine(nouveau_repertoire(), DraneDor.Cl_Commun.nom_fichier_configuration)
+        TrombinoCommun.Cl_Commun.repertoire_travail = nouveau_repertoire() & "\"
+        Return TrombinoCommun.Cl_Commun.chemin_fichier_configuration
+    End Function
+
+    ''' <summary>
+    ''' Exécute une action du programme en répondant aux fenêtres modales qu'elle ouvre : chaque fenêtre
+    ''' est passée à repondre (qui clique le bouton voulu) ou, sans réponse, fermée. Renvoie les textes
+    ''' affichés dans ces fenêtres.
+    ''' </summary>
+    Public Function executer_avec_dialogues(ByVal action As Action, Optional ByVal repondre As Action(Of Form) = Nothing) As List(Of String)
+        Dim textes As New List(Of String)
+        Dim vues As New HashSet(Of Form)
+        Dim minuterie As New Timer With {.Interval = 200}
+        AddHandler minuterie.Tick, Sub()
+                                       For Each fenetre As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                           If fenetre.Modal AndAlso fenetre.Visible AndAlso vues.Add(fenetre) Then
+                                               textes.Add(fenetre.Text & " | " & String.Join(" | ", textes_controles(fenetre)))
+                                               If repondre Is Nothing Then
+                                                   fenetre.Close()
+                                               Else
+                                                   repondre(fenetre)
+                                               End If
+                                           End If
+                                       Next
+                                   End Sub
+        minuterie.Start()
+        Try
+            action()
+        Finally
+            minuterie.Stop()
+        End Try
+        Return textes
+    End Function
+
+    Private Function textes_controles(ByVal parent As Control) As List(Of String)
+        Dim textes As New List(Of String)
+        ' La boîte de message de Mono dessine son texte elle-même : il est lu dans son champ
+        Dim champ_texte As Reflection.FieldInfo = parent.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        If champ_texte IsNot Nothing Then
+            textes.Add(CStr(champ_texte.GetValue(parent)))
+        End If
+        For Each controle As Control In parent.Controls
+            If controle.Text <> "" Then
+                textes.Add(controle.Text)
+            End If
+            textes.AddRange(textes_controles(controle))
+        Next
+        Return textes
+    End Function
+
+End Module
