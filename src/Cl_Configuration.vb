@@ -351,7 +351,7 @@ Public Class Cl_Configuration
             ' CStr uses the current culture, as do IsNumeric and CSng when reading, so the
             ' decimal separator matches only under the same culture.
             fichier.WriteLine("LUMINOSITE=" & CStr(Cl_Commun.luminosite_photos))
-            fichier.WriteLine("IMPRESSION_PORTRAIT=" & CStr(Cl_Commun.impression_portrait))
+            fichier.WriteLine("IMPRESSION_PORTRAIT=" & CStr(TrombinoCommun.Cl_Fonctions.transforme_booleen(Cl_Commun.impression_portrait)))
             fichier.WriteLine("NB_PHOTOS_PAR_ELEVE=" & CStr(Cl_Commun.nb_photos_par_eleve))
             fichier.WriteLine("SEPARATEUR_CSV=" & TrombinoCommun.Cl_Commun.separateur_csv)
             ' Written as "1" or "0" to match the "1" test when reading.
