@@ -152,14 +152,20 @@ Namespace Global.TrombinoCommun
             Throw New NotImplementedException("Photos of a pupil: display, delete, absent, best photo, rotate, zoom, histogram, class photo, folder import, photo export")
         End Function
 
+        ''' <summary>
+        ''' Répertoire des photos nominatives de la classe de l'élève ([base]\nominatives\[classe]\)
+        ''' </summary>
         Public ReadOnly Property repertoire_photo_nominative As String
             Get
-                Throw New NotImplementedException("Licence-group jobs: complete and joined, tested behind the check")
+                Return Cl_InfosApplication.repertoire_en_cours & Cl_Commun.repertoire_photos_nominatives & Cl_Fonctions.enlever_caracteres_speciaux(classe) & "\"
             End Get
         End Property
 
+        ''' <summary>
+        ''' Photo nominative de l'élève : [Nom] [Prenom].jpg, puis [Nom] [Prenom]-[index].jpg au-delà de la première
+        ''' </summary>
         Public Function get_chemin_photo_nominative(ByVal index_photo As Integer) As String
-            Throw New NotImplementedException("Licence-group jobs: complete and joined, tested behind the check")
+            Return repertoire_photo_nominative & Cl_Fonctions.enlever_caracteres_speciaux(nom & " " & prenom) & If(index_photo > 1, "-" & index_photo, "") & Cl_Commun.extension_photos
         End Function
 
         Public Function get_nb_photos(ByVal type_photo As Cl_Commun.TypePhoto) As Integer
