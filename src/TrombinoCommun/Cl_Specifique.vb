@@ -10,7 +10,6 @@ Namespace Global.TrombinoCommun
         ''' Groupes de licence connus
         ''' </summary>
         Public Enum groupes
-            aucun = 0
             standard
             DRAREVEX
             exp_edt_us
@@ -22,9 +21,9 @@ Namespace Global.TrombinoCommun
         End Enum
 
         ''' <summary>
-        ''' Groupe de la licence enregistrée (aucun sans licence)
+        ''' Groupes de la licence enregistrée (aucun sans licence)
         ''' </summary>
-        Private Shared groupe_licence As groupes = groupes.aucun
+        Private Shared ReadOnly groupes_licence As New List(Of groupes)
 
         ''' <summary>
         ''' Indique si une licence valide est enregistrée. Cette version ne vérifie ni n'accepte aucune clé.
@@ -37,7 +36,7 @@ Namespace Global.TrombinoCommun
         ''' Indique si la licence en cours appartient au groupe demandé
         ''' </summary>
         Public Shared Function licence_appartient_groupe(ByVal groupe As groupes) As Boolean
-            Return licence_valide() AndAlso groupe = groupe_licence
+            Return licence_valide() AndAlso groupes_licence.Contains(groupe)
         End Function
 
     End Class
