@@ -64,7 +64,7 @@ Public Class Cl_Photo
     ''' </summary>
     Public Sub New(ByVal numero As Integer, ByVal chemin_fichier As String, ByVal nom_eleve As String, ByVal texte_tooltip As String, ByVal p5 As Boolean, ByVal largeur_conteneur As Integer, ByVal dimension As Integer, ByVal rotation As Integer)
         Me.rotation = rotation
-        Dim nb_par_ligne As Integer = Math.Max(1, largeur_conteneur \ (dimension + marge))
+        Dim nb_par_ligne As Integer = Math.Max(1, (largeur_conteneur + marge) \ (dimension + marge))
         Size = New Size(dimension, dimension + 20)
         Location = New Point(((numero - 1) Mod nb_par_ligne) * (dimension + marge), ((numero - 1) \ nb_par_ligne) * (Height + marge))
 
