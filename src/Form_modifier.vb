@@ -140,7 +140,7 @@ Public Class Form_modifier
             Dim sql As String
             Dim ok_maj As Boolean = True
 
-            Dim eleve As TrombinoCommun.Cl_Eleve = eleve_modifie
+            Dim eleve As New TrombinoCommun.Cl_Eleve(eleve_modifie.num_auto, eleve_modifie.numero, eleve_modifie.numero_ine, eleve_modifie.numero_photo, eleve_modifie.nom, eleve_modifie.particule, eleve_modifie.prenom, eleve_modifie.classe, eleve_modifie.est_frere_soeur, eleve_modifie.sexe_garcon, eleve_modifie.date_naissance, eleve_modifie.lieu_naissance, eleve_modifie.langue1, eleve_modifie.langue2, eleve_modifie.option1, eleve_modifie.option2, eleve_modifie.etablissement_origine, eleve_modifie.ville_origine, eleve_modifie.formation_origine, eleve_modifie.nom_responsable_legal, eleve_modifie.prenom_responsable_legal, eleve_modifie.csp_responsable_legal, eleve_modifie.adresse1_responsable_legal, eleve_modifie.adresse2_responsable_legal, eleve_modifie.code_postal_responsable_legal, eleve_modifie.ville_responsable_legal, eleve_modifie.tel_domicile_responsable_legal, eleve_modifie.tel_travail_responsable_legal, eleve_modifie.tel_portable_responsable_legal, eleve_modifie.regime, eleve_modifie.redouble)
 
             eleve.numero = Me.txt_numero.Text.Trim()
             eleve.nom = Me.txt_nom.Text.Trim()
