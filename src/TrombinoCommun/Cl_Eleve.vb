@@ -145,6 +145,8 @@ Namespace Global.TrombinoCommun
         ''' Chemin d'une photo de l'élève : [base]\photos\[numero]-[index]_[type].jpg (un index inférieur à 1 désigne la photo 1)
         ''' </summary>
         Public Function get_chemin_photo(ByVal type_photo As Cl_Commun.TypePhoto, ByVal index_photo As Integer) As String
+            ' Les prises et l'import écrivent directement à ce chemin : le répertoire des photos doit exister
+            Cl_Fonctions.creer_repertoire(Cl_InfosApplication.repertoire_en_cours & Cl_Commun.repertoire_photos)
             Return Cl_InfosApplication.repertoire_en_cours & Cl_Commun.repertoire_photos & numero & "-" & Math.Max(index_photo, 1) & Cl_Fonctions.get_nom_type_photo(type_photo) & Cl_Commun.extension_photos
         End Function
 

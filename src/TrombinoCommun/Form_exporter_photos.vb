@@ -210,7 +210,7 @@ Namespace Global.TrombinoCommun
         Private Shared Function get_nom_fichier(ByVal format_nom As String, ByVal eleve As Cl_Eleve) As String
             Dim nom As String = format_nom
             For Each champ As String() In {({"[Nom]", eleve.nom}), ({"[Prenom]", eleve.prenom}), ({"[particule]", eleve.particule}), ({"[classe]", eleve.classe}), ({"[numero_ine]", eleve.numero_ine}), ({"[est_frere_soeur]", If(eleve.est_frere_soeur, "FS-", "")})}
-                nom = Replace(nom, champ(0), champ(1), Compare:=CompareMethod.Text)
+                nom = nom.Replace(champ(0), champ(1))
             Next
             Return Cl_Fonctions.enlever_caracteres_speciaux(nom)
         End Function

@@ -1,0 +1,326 @@
+Imports System.Reflection
+
+''' <summary>
+''' Photos d'un élève (J10, J33-J41, J43) : affichage, suppression, absent, meilleure photo, rotation, zoom,
+''' histogramme, photo de classe, import d'un répertoire, export ; puis les règles sur lesquelles ils reposent.
+''' </summary>
+Public Class Photos_Tests
+
+#Region "Préparation"
+    ''' <summary>
+    ''' Base neuve (classes 3A : 3 élèves, 4B : 2 élèves), fenêtre principale ouverte sur elle
+    ''' </summary>
+    Private Shared Function ouvrir_principale() As DraneDor.Form_principale
+        Outils.nouvelle_configuration()
+        Dim config As New DraneDor.Cl_Configuration()
+        Dim base As String = Path.Combine(Outils.nouveau_repertoire(), "eleves.mdb")
+        DraneDor.Form_importer.creer_base_eleve(base, "Collège", "Ville", "2026-2027", "0671234")
+        Dim connexion = Cl_Fonctions.ouvrir_connexion_access(base)
+        For Each ligne As String In {"3A|1001|DURAND|Alice|INE1", "3A|1002|MARTIN|Bruno|", "3A|1003|PETIT|Chloé|INE3", "4B|2001|BERNARD|Hugo|INE4", "4B|2002|LEROY|Inès|"}
+            Dim champs As String() = ligne.Split("|"c)
+            Dim eleve As New Cl_Eleve With {.classe = champs(0), .numero = champs(1), .nom = champs(2), .prenom = champs(3), .numero_ine = champs(4)}
+            eleve.Inserer(connexion)
+        Next
+        connexion.Close()
+        Dim fenetre As New DraneDor.Form_principale()
+        Outils.executer_avec_dialogues(Sub() fenetre.Show())
+        fenetre.ouvrir_base_eleve(base, True)
+        Return fenetre
+    End Function
+
+    ''' <summary>
+    ''' Sélectionne la classe puis l'élève (dans l'ordre nom, prénom) dans la fenêtre principale
+    ''' </summary>
+    Private Shared Function selectionner(ByVal fenetre As DraneDor.Form_principale, ByVal classe As String, ByVal index_eleve As Integer) As Cl_Eleve
+        fenetre.get_objet_lst_classes().Text = classe
+        fenetre.get_objet_lst_eleves().SelectedIndex = index_eleve
+        Application.DoEvents()
+        Return DirectCast(fenetre.get_objet_lst_eleves().SelectedItem.row(3), Cl_Eleve)
+    End Function
+
+    ''' <summary>
+    ''' Ecrit une photo (paire normale et réduite) unie de la couleur donnée, de largeur x hauteur
+    ''' </summary>
+    Private Shared Sub ecrire_photo(ByVal eleve As Cl_Eleve, ByVal index As Integer, ByVal couleur As Color, Optional ByVal largeur As Integer = 30, Optional ByVal hauteur As Integer = 40)
+        For Each type_photo As Cl_Commun.TypePhoto In {Cl_Commun.TypePhoto.grand, Cl_Commun.TypePhoto.reduit}
+            File.WriteAllBytes(eleve.get_chemin_photo(type_photo, index), image_jpeg(couleur, largeur, hauteur))
+        Next
+    End Sub
+
+    Private Shared Function image_jpeg(ByVal couleur As Color, ByVal largeur As Integer, ByVal hauteur As Integer) As Byte()
+        Using image As New Bitmap(largeur, hauteur), flux As New MemoryStream()
+            Graphics.FromImage(image).Clear(couleur)
+            image.Save(flux, Imaging.ImageFormat.Jpeg)
+            Return flux.ToArray()
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Couleur du centre d'une photo
+    ''' </summary>
+    Private Shared Function couleur_photo(ByVal chemin As String) As Color
+        Using image As New Bitmap(New MemoryStream(File.ReadAllBytes(chemin)))
+            Return image.GetPixel(image.Width \ 2, image.Height \ 2)
+        End Using
+    End Function
+
+    Private Shared Function est_rouge(ByVal chemin As String) As Boolean
+        Dim c As Color = couleur_photo(chemin)
+        Return c.R > 200 AndAlso c.G < 60 AndAlso c.B < 60
+    End Function
+
+    ''' <summary>
+    ''' Icône d'action (img_supprimer, img_meilleure, img_rotation_droite, img_histogramme) de la photo position
+    ''' </summary>
+    Private Shared Function icone(ByVal fenetre As Form, ByVal nom As String, ByVal position As Integer) As PictureBox
+        Return fenetre.Controls.Find(nom, True).Cast(Of PictureBox)().Where(Function(p) CStr(p.Tag).EndsWith(If(nom.StartsWith("img_rotation") OrElse nom = "img_histogramme", "-" & position & "_normale.jpg", CStr(position)))).First()
+    End Function
+
+    Private Shared Sub cliquer(ByVal controle As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(controle, {EventArgs.Empty})
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Function appeler(ByVal objet As Object, ByVal methode As String, ParamArray ByVal parametres As Object()) As Object
+        Return objet.GetType().GetMethod(methode, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(objet, parametres)
+    End Function
+
+    ''' <summary>
+    ''' Ferme la base et cache la fenêtre (la fermer quitte le programme par End)
+    ''' </summary>
+    Private Shared Sub fermer(ByVal fenetre As DraneDor.Form_principale)
+        fenetre.fermer_connexion_base_eleves()
+        fenetre.Hide()
+    End Sub
+
+    Private Shared Function photos_affichees(ByVal fenetre As Form) As Integer
+        Return fenetre.Controls.Find("pnl_photos_eleve", True)(0).Controls.OfType(Of PictureBox)().Count(Function(p) p.Name = "")
+    End Function
+#End Region
+
+#Region "Travaux"
+    <Fact>
+    Public Sub j10_photos_affichees_avec_icones_et_j34_suppression_renumerote()
+        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
+        Dim eleve As Cl_Eleve = selectionner(fenetre, "4B", 0)
+        ecrire_photo(eleve, 1, Color.Red)
+        ecrire_photo(eleve, 2, Color.Lime)
+        ecrire_photo(eleve, 3, Color.Blue)
+        eleve = selectionner(fenetre, "4B", 1)
+        eleve = selectionner(fenetre, "4B", 0)
+        Assert.Equal(3, photos_affichees(fenetre))
+        Assert.Equal(3, fenetre.Controls.Find("img_meilleure", True).Length)
+        cliquer(icone(fenetre, "img_supprimer", 2))
+        Assert.Equal(2, eleve.get_nb_photos(Cl_Commun.TypePhoto.ELEVE))
+        Assert.True(est_rouge(eleve.get_chemin_photo(Cl_Commun.TypePhoto.NORMALE, 1)))
+        Assert.True(couleur_photo(eleve.get_chemin_photo(Cl_Commun.TypePhoto.NORMALE, 2)).B > 200)
+        Assert.True(couleur_photo(eleve.get_chemin_photo(Cl_Commun.TypePhoto.REDUITE, 2)).B > 200)
+        Assert.Equal(2, photos_affichees(fenetre))
+        fermer(fenetre)
+    End Sub
+
+    <Fact>
+    Public Sub j33_supprimer_photo_efface_toutes_les_photos()
+        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
+        Dim eleve As Cl_Eleve = selectionner(fenetre, "4B", 0)
+        ecrire_photo(eleve, 1, Color.Red)
+        ecrire_photo(eleve, 2, Color.Blue)
+        appeler(fenetre, "supprimer_toutes_photos_eleve", False)
+        Assert.Empty(Directory.GetFiles(Cl_InfosApplication.repertoire_en_cours & Cl_Commun.repertoire_photos))
+        Assert.Equal(0, photos_affichees(fenetre))
+        fermer(fenetre)
+    End Sub
+
+    <Fact>
+    Public Sub j35_absent_devient_photo_et_classe_finie()
+        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
+        Dim eleve As Cl_Eleve = selectionner(fenetre, "4B", 1)
+        ecrire_photo(selectionner(fenetre, "4B", 0), 1, Color.Red)
+        eleve = selectionner(fenetre, "4B", 1)
+        ecrire_photo(eleve, 1, Color.Red)
+        ecrire_photo(eleve, 2, Color.Red)
+        appeler(fenetre, "placer_photo_eleve_absent")
+        Assert.Equal(1, eleve.get_nb_photos(Cl_Commun.TypePhoto.photo_eleve))
+        Assert.Equal(File.ReadAllBytes(DraneDor.Cl_Commun.photo_eleve_absent), File.ReadAllBytes(eleve.get_chemin_photo(Cl_Commun.TypePhoto.fidentite, 1)))
+        Assert.Contains("4B", DirectCast(GetType(DraneDor.Form_principale).GetField("classes_photos_finies", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).GetValue(fenetre), List(Of String)))
+        fermer(fenetre)
+    End Sub
+
+    <Fact>
+    Public Sub j36_meilleure_photo_devient_photo_1_j37_rotation_j38_zoom_j39_histogramme()
+        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
+        Dim eleve As Cl_Eleve = selectionner(fenetre, "4B", 0)
+        ecrire_photo(eleve, 1, Color.Blue)
+        ecrire_photo(eleve, 2, Color.Red, 60, 40)
+        eleve = selectionner(fenetre, "4B", 1)
+        eleve = selectionner(fenetre, "4B", 0)
+        cliquer(icone(fenetre, "img_meilleure", 2))
+        Assert.True(est_rouge(eleve.get_chemin_photo(Cl_Commun.TypePhoto.trombine, 1)))
+        Assert.True(est_rouge(eleve.get_chemin_photo(Cl_Commun.TypePhoto.reference, 1)))
+        cliquer(icone(fenetre, "img_rotation_droite", 1))
+        Using image As New Bitmap(New MemoryStream(File.ReadAllBytes(eleve.get_chemin_photo(Cl_Commun.TypePhoto.NORMALE, 1))))
+            Assert.Equal(New Size(40, 60), image.Size)
+        End Using
+        Dim fenetres As New List(Of Form)
+        Outils.executer_avec_dialogues(Sub() cliquer(fenetre.Controls.Find("pnl_photos_eleve", True)(0).Controls.OfType(Of PictureBox)().First(Function(p) p.Name = "" AndAlso CInt(p.Tag) = 1)), Sub(f)
+                                                                                                                                                                                              fenetres.Add(f)
+                                                                                                                                                                                              f.Close()
+                                                                                                                                                                                          End Sub)
+        Assert.IsType(Of DraneDor.Form_zoom)(fenetres.Single())
+        cliquer(icone(fenetre, "img_histogramme", 1))
+        Assert.Contains(Application.OpenForms.Cast(Of Form)(), Function(f) TypeOf f Is DraneDor.Form_histogramme AndAlso f.Visible)
+        fermer(fenetre)
+    End Sub
+
+    <Fact>
+    Public Sub j40_parcourir_place_la_photo_de_classe_avec_loupe()
+        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
+        Dim eleve As Cl_Eleve = selectionner(fenetre, "3A", 0)
+        Dim source As String = Path.Combine(Outils.nouveau_repertoire(), "classe.jpg")
+        File.WriteAllBytes(source, image_jpeg(Color.Red, 80, 50))
+        ' La boîte de choix de fichier de Mono n'est pas une fenêtre de l'application : elle est remplie par ses champs
+        Dim dialogue As FileDialog = DirectCast(GetType(DraneDor.Form_principale).GetProperty("dlg_selectionner_photo_classe", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fenetre), FileDialog)
+        Dim champ = Function(nom As String) GetType(FileDialog).GetField(nom, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialogue)
+        Dim minuterie As New Timer With {.Interval = 200}
+        AddHandler minuterie.Tick, Sub()
+                                       If DirectCast(champ("openSaveButton"), Button).Visible Then
+                                           minuterie.Stop()
+                                           DirectCast(champ("fileNameComboBox"), ComboBox).Text = source
+                                           DirectCast(champ("openSaveButton"), Button).PerformClick()
+                                       End If
+                                   End Sub
+        minuterie.Start()
+        Outils.executer_avec_dialogues(Sub() appeler(fenetre, "parcourir_photo_classe"))
+        Assert.True(est_rouge(eleve.get_chemin_photo_classe(Cl_Commun.TypePhoto.photo_de_classe)))
+        Assert.True(File.Exists(eleve.get_chemin_photo_classe(Cl_Commun.TypePhoto.photo_reduit)))
+        Assert.True(fenetre.Controls.Find("img_loupe_photo_classe", True)(0).Visible)
+        fermer(fenetre)
+    End Sub
+
+    <Fact>
+    Public Sub j41_import_repertoire_avec_absent_et_pas_de_photo()
+        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
+        Dim repertoire As String = Outils.nouveau_repertoire()
+        For Each nom_couleur In {("b.jpg", Color.Lime), ("a.jpg", Color.Red), ("c.jpg", Color.Blue)}
+            File.WriteAllBytes(Path.Combine(repertoire, nom_couleur.Item1), image_jpeg(nom_couleur.Item2, 30, 40))
+        Next
+        Dim import As New DraneDor.Form_importer_asynchrone(fenetre)
+        Outils.executer_avec_dialogues(Sub() import.Show())
+        import.Controls.Find("txt_repertoire", True)(0).Text = repertoire
+        DirectCast(import.Controls.Find("lst_classes", True)(0), ComboBox).SelectedIndex = 0
+        Outils.executer_avec_dialogues(Sub() appeler(import, "simuler"))
+        Dim tuiles As List(Of DraneDor.Cl_Photo) = import.Controls.Find("pnl_photos", True)(0).Controls.Cast(Of DraneDor.Cl_Photo)().ToList()
+        Assert.Equal({"a.jpg", "b.jpg", "c.jpg"}, tuiles.Select(Function(t) Path.GetFileName(t.chemin_fichier)))
+        tuiles(1).ContextMenuStrip.Items(0).PerformClick()
+        tuiles(2).ContextMenuStrip.Items(2).PerformClick()
+        Dim textes As List(Of String) = Outils.executer_avec_dialogues(Sub() appeler(import, "valider_simulation"))
+        Assert.Contains(textes, Function(t) t.Contains(Cl_Commun.langue.get_texte("importPhotosTermine") & " 2"))
+        Dim eleves As New Cl_Eleves
+        eleves.ChargerElevesClasse("3A", Cl_Commun.base_eleve, Cl_Eleve.champ.nom, Cl_Eleve.champ.prenom)
+        Assert.True(est_rouge(eleves(0).get_chemin_photo(Cl_Commun.TypePhoto.photo_eleve, 1)))
+        Assert.True(eleves(1).photo_existe(1, Cl_Commun.TypePhoto.fidentite))
+        Assert.Equal(0, eleves(2).get_nb_photos(Cl_Commun.TypePhoto.NORMALE))
+        fermer(fenetre)
+    End Sub
+
+    <Fact>
+    Public Sub j41_repertoire_sans_image_donne_le_message()
+        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
+        Dim import As New DraneDor.Form_importer_asynchrone(fenetre)
+        Outils.executer_avec_dialogues(Sub() import.Show())
+        import.Controls.Find("txt_repertoire", True)(0).Text = Outils.nouveau_repertoire()
+        DirectCast(import.Controls.Find("lst_classes", True)(0), ComboBox).SelectedIndex = 0
+        Dim textes As List(Of String) = Outils.executer_avec_dialogues(Sub() appeler(import, "simuler"))
+        Assert.Contains(textes, Function(t) t.Contains(Cl_Commun.langue.get_texte("selectionRepertoireImportPhotosSansPhotos")))
+        Assert.True(import.Controls.Find("pnl_etape1", True)(0).Visible)
+        fermer(fenetre)
+    End Sub
+
+    <Fact>
+    Public Sub j43_exporter_les_photos_des_eleves_coches()
+        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
+        ecrire_photo(selectionner(fenetre, "3A", 0), 1, Color.Red)
+        ecrire_photo(selectionner(fenetre, "4B", 0), 1, Color.Blue)
+        Dim destination As String = Outils.nouveau_repertoire()
+        Outils.executer_avec_dialogues(Sub() appeler(fenetre, "exporter_photos"), Sub(f)
+                                                                                   If TypeOf f Is Form_exporter_photos Then
+                                                                                       Dim liste As CheckedListBox = f.Controls.OfType(Of CheckedListBox)().First()
+                                                                                       liste.SetItemChecked(0, True)
+                                                                                       f.Controls.OfType(Of ComboBox)().First().Text = "[classe]_[Prenom] [Nom]"
+                                                                                       f.Controls.OfType(Of CheckBox)().Last().Checked = True
+                                                                                       f.Controls.OfType(Of TextBox)().First().Text = destination
+                                                                                       f.BeginInvoke(New Action(AddressOf f.Controls.OfType(Of Button)().ElementAt(1).PerformClick))
+                                                                                   Else
+                                                                                       f.Close()
+                                                                                   End If
+                                                                               End Sub)
+        Assert.Equal({Path.Combine(destination, "3A", "3A_Alice DURAND.jpg")}, Directory.GetFiles(destination, "*", SearchOption.AllDirectories))
+        Assert.Contains("[classe]_[Prenom] [Nom]", File.ReadAllText(Cl_Commun.chemin_fichier_configuration))
+        fermer(fenetre)
+    End Sub
+#End Region
+
+#Region "Règles"
+    <Fact>
+    Public Sub type_photo_ce_que_la_prise_ecrit_est_ce_que_les_autres_lisent()
+        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
+        Dim eleve As Cl_Eleve = selectionner(fenetre, "3A", 0)
+        Dim autre As New Cl_Eleve With {.numero = "10011"}
+        ecrire_photo(eleve, 10, Color.Red)
+        ecrire_photo(eleve, 2, Color.Red)
+        ecrire_photo(eleve, 9, Color.Red)
+        ecrire_photo(autre, 1, Color.Red)
+        File.WriteAllBytes(eleve.get_chemin_photo(Cl_Commun.TypePhoto.mini, 2), image_jpeg(Color.Red, 4, 4))
+        ' Ordre croissant des index (10 après 9) et seuls les fichiers de cet élève et de ce type
+        Assert.Equal({2, 9, 10}, eleve.get_toutes_photos(Cl_Commun.TypePhoto.ELEVE).Cast(Of FileInfo)().Select(Function(f) Cl_Fonctions.get_index_photo(f.Name)))
+        Assert.Equal(3, eleve.get_nb_photos(Cl_Commun.TypePhoto.photo_eleve))
+        Assert.Equal(3, eleve.get_toutes_photos(Cl_Commun.TypePhoto.THUMBNAIL).Count)
+        Assert.True(eleve.photo_existe(2, Cl_Commun.TypePhoto.fidentite))
+        ' L'import écrit l'index -1, que l'affichage, l'impression et le zoom lisent en photo 1
+        Assert.Equal(eleve.get_chemin_photo(Cl_Commun.TypePhoto.normale, -1), eleve.get_chemin_photo(Cl_Commun.TypePhoto.trombine, 1))
+        eleve.supprimer_photos(Cl_Commun.TypePhoto.MINIATURE)
+        Assert.Equal(8, Directory.GetFiles(Cl_InfosApplication.repertoire_en_cours & Cl_Commun.repertoire_photos).Length)
+        fermer(fenetre)
+    End Sub
+
+    <Fact>
+    Public Sub changer_de_numero_renomme_les_photos()
+        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
+        Dim eleve As Cl_Eleve = selectionner(fenetre, "3A", 0)
+        ecrire_photo(eleve, 1, Color.Red)
+        ecrire_photo(eleve, 2, Color.Red)
+        Dim modifie As New Cl_Eleve With {.numero = "9999"}
+        eleve.renommer_photos(modifie)
+        Assert.Equal(0, eleve.get_nb_photos(Cl_Commun.TypePhoto.NORMALE))
+        Assert.Equal(2, modifie.get_nb_photos(Cl_Commun.TypePhoto.NORMALE))
+        Assert.Equal(2, modifie.get_nb_photos(Cl_Commun.TypePhoto.REDUITE))
+        fermer(fenetre)
+    End Sub
+
+    <Fact>
+    Public Sub formats_d_export_homonymes_et_photos_suivantes()
+        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
+        Dim hugo As Cl_Eleve = selectionner(fenetre, "4B", 0)
+        hugo.particule = "de" : hugo.est_frere_soeur = True
+        Cl_Fonctions.ExecuterSQL(Cl_Commun.base_eleve, "UPDATE eleves SET particule = 'de', est_frere_soeur = 1, nom = 'DURAND', prenom = 'Alice' WHERE numero = '2001';")
+        ecrire_photo(hugo, 1, Color.Red)
+        ecrire_photo(hugo, 2, Color.Blue)
+        ecrire_photo(selectionner(fenetre, "3A", 0), 1, Color.Red)
+        ecrire_photo(selectionner(fenetre, "3A", 1), 1, Color.Red)
+        Dim export As New Form_exporter_photos(fenetre, Cl_Commun.infos_application)
+        export.charger_formulaire()
+        export.cocher_tous_les_eleves()
+        Dim destination As String = Outils.nouveau_repertoire()
+        export.exporter_photos_format("[est_frere_soeur][classe]-[particule] [Nom] [Prenom]", destination & "\labo", True, "", "", False, True)
+        export.exporter_photos_format("[Nom] [Prenom]", destination & "\alpha", False, "", "", False, False)
+        export.exporter_photos_format("[numero_ine]", destination & "\ine", False, "", "", False, False)
+        Dim noms = Function(sous As String) Directory.GetFiles(Path.Combine(destination, sous)).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(n) n, StringComparer.Ordinal).ToArray()
+        Assert.Equal({"3A- DURAND Alice.jpg", "3A- MARTIN Bruno.jpg", "FS-4B-de DURAND Alice-2.jpg", "FS-4B-de DURAND Alice.jpg"}, noms("labo"))
+        Assert.Equal({"DURAND Alice (2).jpg", "DURAND Alice.jpg", "MARTIN Bruno.jpg"}, noms("alpha"))
+        Assert.Equal({"INE1.jpg", "INE4.jpg"}, noms("ine"))
+        Assert.Equal(File.ReadAllBytes(hugo.get_chemin_photo(Cl_Commun.TypePhoto.REDUITE, 1)), File.ReadAllBytes(Path.Combine(destination, "alpha", "DURAND Alice (2).jpg")))
+        fermer(fenetre)
+    End Sub
+#End Region
+
+End Class
