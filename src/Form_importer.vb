@@ -69,7 +69,8 @@ Public Class Form_importer
     End Sub
 
     ''' <summary>
-    ''' Crée la base de l'établissement saisi (refusé si elle existe déjà) et y importe les élèves lus
+    ''' Crée le répertoire de l'établissement saisi, avec celui des photos, et sa base (refusé si elle existe
+    ''' déjà), puis y importe les élèves lus
     ''' </summary>
     Private Sub btn_valider_Click(ByVal sender As Object, ByVal e As EventArgs)
         Try
@@ -83,7 +84,7 @@ Public Class Form_importer
                 Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("baseEleveExisteDeja"), chemin_base, "btn_valider_Click", Me.Name, True)
                 Return
             End If
-            Cl_Fonctions.creer_repertoire(Cl_Commun.repertoire_travail & nom_repertoire)
+            Cl_Fonctions.creer_repertoire(Cl_Commun.repertoire_travail & nom_repertoire & Cl_Commun.repertoire_photos)
             creer_base_eleve(chemin_base, txt_libelle.Text.Trim(), txt_ville.Text.Trim(), txt_annee_scolaire.Text.Trim(), txt_code.Text.Trim())
             importer_eleves(chemin_base, eleves_importes)
             nom_nouvelle_base = chemin_base

@@ -25,7 +25,7 @@ Namespace Global.TrombinoCommun
             If afficher_detail AndAlso message_technique <> "" Then
                 texte &= vbCrLf & vbCrLf & message_technique
             End If
-            MessageBox.Show(texte, titre_messages(), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            afficher_message(texte, MessageBoxIcon.Error)
         End Sub
 
         ''' <summary>
@@ -33,7 +33,20 @@ Namespace Global.TrombinoCommun
         ''' </summary>
         Public Shared Sub affiche_information(ByVal message As String, ByVal nom_methode As String, ByVal nom_fenetre As String)
             Logger.info(nom_fenetre, nom_methode, message, Logger.TypeLog.INFORMATION)
-            MessageBox.Show(message, titre_messages(), MessageBoxButtons.OK, MessageBoxIcon.Information)
+            afficher_message(message, MessageBoxIcon.Information)
+        End Sub
+
+        ''' <summary>
+        ''' Affiche le message sur le fil de la fenêtre principale quand il vient d'un autre fil (transfert,
+        ''' impression) : sous Mono, une boîte modale ouverte sur un autre fil touche aux autres fenêtres
+        ''' </summary>
+        Private Shared Sub afficher_message(ByVal texte As String, ByVal icone As MessageBoxIcon)
+            Dim fenetre As Form = If(Application.OpenForms.Count > 0, Application.OpenForms(0), Nothing)
+            If fenetre IsNot Nothing AndAlso fenetre.InvokeRequired Then
+                fenetre.Invoke(New Action(Of String, MessageBoxIcon)(AddressOf afficher_message), texte, icone)
+            Else
+                MessageBox.Show(texte, titre_messages(), MessageBoxButtons.OK, icone)
+            End If
         End Sub
 
         Private Shared Function titre_messages() As String
