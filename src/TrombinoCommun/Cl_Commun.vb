@@ -87,6 +87,11 @@ Namespace Global.TrombinoCommun
         ''' </summary>
         Public Shared ReadOnly site_calrovio As String = System.Configuration.ConfigurationManager.AppSettings("site")
         Public Shared ReadOnly email_support As String = System.Configuration.ConfigurationManager.AppSettings("email_support")
+        ''' <summary>
+        ''' Adresse qui répond la dernière version publiée, et adresse de réception des journaux de diagnostic
+        ''' </summary>
+        Public Shared adresse_mise_a_jour As String = System.Configuration.ConfigurationManager.AppSettings("adresse_mise_a_jour")
+        Public Shared adresse_envoi_debug As String = System.Configuration.ConfigurationManager.AppSettings("adresse_envoi_debug")
 #End Region
 
 #Region "Paramètres utilisateur"

@@ -47,10 +47,21 @@ Namespace Global.TrombinoCommun
         End Sub
 
         ''' <summary>
-        ''' Envoie le journal et le fichier de configuration au support. Renvoie True si l'envoi a réussi.
+        ''' Envoie le journal et le fichier de configuration à l'adresse de réception du support (un envoi par fichier).
+        ''' Renvoie True si l'envoi a réussi, False s'il n'y a pas de journal ; une erreur réseau remonte à l'appelant.
         ''' </summary>
         Public Shared Function envoyerDebug(ByVal chemin_fichier_configuration As String) As Boolean
-            Throw New NotImplementedException("Update notice, diagnostics to support, help")
+            If chemin_log = "" OrElse Not IO.File.Exists(chemin_log) Then
+                Return False
+            End If
+            Using client As New System.Net.WebClient()
+                For Each chemin As String In {chemin_log, chemin_fichier_configuration}
+                    If IO.File.Exists(chemin) Then
+                        client.UploadData(Cl_Commun.adresse_envoi_debug & "?fichier=" & Uri.EscapeDataString(chemin.Substring(chemin.LastIndexOfAny({"\"c, "/"c}) + 1)), IO.File.ReadAllBytes(chemin))
+                    End If
+                Next
+            End Using
+            Return True
         End Function
 #End Region
 
