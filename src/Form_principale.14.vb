@@ -114,7 +114,7 @@ Partial Public Class Form_principale
     ''' <summary>
     ''' Asks whether to send diagnostics automatically or manually. Only the first button tries the
     ''' automatic send. Any other answer, a False return or an exception falls through to the manual
-    ''' path, which writes the support address into the log and opens that log in Notepad.
+    ''' path, which writes the support address into the log and opens that log with the default viewer (Notepad on Windows).
     ''' </summary>
     Private Sub gerer_envoi_infos_debug()
         Try
@@ -144,9 +144,9 @@ Partial Public Class Form_principale
                 Logger.info("", "", "", Logger.TypeLog.INFORMATION)
                 Logger.info("", "", Cl_Commun.langue.get_texte("envoiMailSupport") + " " + Cl_Commun.email_support, Logger.TypeLog.INFORMATION)
                 Dim chemin_log As String = Logger.getCheminLog()
-                ' Any failure here, including Notepad not starting, is swallowed by the outer
+                ' Any failure here, including the viewer not starting, is swallowed by the outer
                 ' catch with no message.
-                Process.Start("notepad.exe", chemin_log)
+                Cl_Fonctions.ouvrir_avec_application_par_defaut(chemin_log)
             End If
 
         Catch ex As Exception

@@ -155,7 +155,7 @@ Partial Public Class Form_principale
 
     Private Sub ouvrir_site_mise_a_jour()
         Try
-            System.Diagnostics.Process.Start(Cl_Commun.site_calrovio)
+            Cl_Fonctions.ouvrir_avec_application_par_defaut(Cl_Commun.site_calrovio)
         Catch ex As Exception
             Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("erreurOuvertureSite") & " " & Cl_Commun.site_calrovio & ". " & Cl_Commun.langue.get_texte("veuillezRecommencer"), ex.Message, "confirmer_supprimer_photo_eleve", Me.Name, True)
         End Try
@@ -317,6 +317,10 @@ Partial Public Class Form_principale
                 touche.Handled = True
                 ' F8 replaces all of the selected pupil's photos with the absent photo.
                 placer_photo_eleve_absent()
+            ElseIf touche.KeyValue = 112 Then
+                '112 = F1 (le HelpProvider de Mono n'ouvre pas le fichier d'aide)
+                touche.Handled = True
+                ouvrir_aide()
             End If
         Catch ex As Exception
             Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("erreurAccesToucheRaccourci"), ex.Message, "touches_raccourci", Me.Name, True)

@@ -157,6 +157,18 @@ Namespace Global.TrombinoCommun
         End Sub
 
         ''' <summary>
+        ''' Ouvre un fichier ou une adresse web avec l'application par défaut du poste. Sous Linux, Process.Start
+        ''' de Mono ne passe pas un document à xdg-open : on l'appelle directement, avec un chemin en /.
+        ''' </summary>
+        Public Shared Sub ouvrir_avec_application_par_defaut(ByVal chemin As String)
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                Process.Start("xdg-open", """" & chemin.Replace("\", "/") & """")
+            Else
+                Process.Start(chemin)
+            End If
+        End Sub
+
+        ''' <summary>
         ''' Suffixe du nom de fichier d'un type de photo
         ''' </summary>
         Public Shared Function get_nom_type_photo(ByVal type_photo As TypePhoto) As String
