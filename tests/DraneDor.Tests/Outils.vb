@@ -1,3 +1,5 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Préparation commune des tests : l'état partagé du programme tel que Form_principale le met en place
 ''' </summary>
