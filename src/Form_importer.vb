@@ -53,7 +53,7 @@ Public Class Form_importer
         Me.MinimizeBox = False
         Me.ClientSize = New Size(420, 175)
         txt_annee_scolaire.Text = If(Now.Month >= 8, Now.Year, Now.Year - 1) & "-" & If(Now.Month >= 8, Now.Year + 1, Now.Year)
-        Dim libelles As String() = {"etablissementScolaire", "villeEtablissement", "anneeScolaire", "codeEtablissement"}
+        Dim libelles As String() = {"etablissementScolaire", "villeLibelle", "anneeScolaire", "codeEtablissementLibelle"}
         Dim zones As TextBox() = {txt_libelle, txt_ville, txt_annee_scolaire, txt_code}
         For i As Integer = 0 To zones.Length - 1
             Me.Controls.Add(New Label With {.Text = Cl_Commun.langue.get_texte(libelles(i)), .Location = New Point(12, 15 + 30 * i), .AutoSize = True})

@@ -28,7 +28,7 @@ Public Class Form_ouvrir
         If Directory.Exists(Cl_Commun.repertoire_travail) Then
             lst_bases.Items.AddRange(New DirectoryInfo(Cl_Commun.repertoire_travail).GetFiles("*.mdb", SearchOption.AllDirectories))
         End If
-        Dim btn_ouvrir As New Button With {.Text = Me.Text, .Bounds = New Rectangle(126, 223, 90, 25)}
+        Dim btn_ouvrir As New Button With {.Text = Me.Text, .Bounds = New Rectangle(12, 223, 200, 25)}
         Dim btn_parcourir As New Button With {.Text = Cl_Commun.langue.get_texte("parcourir"), .Bounds = New Rectangle(222, 223, 90, 25)}
         Dim btn_annuler As New Button With {.Text = Cl_Commun.langue.get_texte("annuler"), .Bounds = New Rectangle(318, 223, 90, 25), .DialogResult = DialogResult.Cancel}
         AddHandler btn_ouvrir.Click, AddressOf btn_ouvrir_Click

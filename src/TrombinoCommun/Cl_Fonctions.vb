@@ -37,11 +37,11 @@ Namespace Global.TrombinoCommun
         End Sub
 
         ''' <summary>
-        ''' Affiche le message sur le fil de la fenêtre principale quand il vient d'un autre fil (transfert,
+        ''' Affiche le message sur le fil de la dernière fenêtre ouverte quand il vient d'un autre fil (transfert,
         ''' impression) : sous Mono, une boîte modale ouverte sur un autre fil touche aux autres fenêtres
         ''' </summary>
         Private Shared Sub afficher_message(ByVal texte As String, ByVal icone As MessageBoxIcon)
-            Dim fenetre As Form = If(Application.OpenForms.Count > 0, Application.OpenForms(0), Nothing)
+            Dim fenetre As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible)
             If fenetre IsNot Nothing AndAlso fenetre.InvokeRequired Then
                 fenetre.Invoke(New Action(Of String, MessageBoxIcon)(AddressOf afficher_message), texte, icone)
             Else
