@@ -33,7 +33,8 @@ Public Class Base_Tests
     End Sub
 
     ''' <summary>
-    ''' Fichier > Nouveau / Importer : Form_importer, l'établissement saisi puis Enregistrer
+    ''' Fichier > Nouveau / Importer : Form_importer, l'établissement saisi puis Enregistrer (cliqué après la
+    ''' réponse, pour que les fenêtres qu'il ouvre soient vues à leur tour)
     ''' </summary>
     Private Shared Function importer(ByVal fichier As String, Optional ByRef textes As List(Of String) = Nothing) As DraneDor.Form_importer
         Dim fenetre As DraneDor.Form_importer = Nothing
@@ -47,7 +48,7 @@ Public Class Base_Tests
                                                     zones(0).Text = "Collège Test"
                                                     zones(1).Text = "Lyon"
                                                     zones(3).Text = "0691234"
-                                                    dialogue.Controls.OfType(Of Button)().First(Function(b) b.Text = texte("btnEnregistrer")).PerformClick()
+                                                    dialogue.BeginInvoke(New Action(AddressOf dialogue.Controls.OfType(Of Button)().First(Function(b) b.Text = texte("btnEnregistrer")).PerformClick))
                                                 End Sub)
         Return fenetre
     End Function
@@ -57,6 +58,13 @@ Public Class Base_Tests
         Outils.executer_avec_dialogues(Sub() frm.ouvrir_base_eleve(chemin, True))
         Return frm
     End Function
+
+    ''' <summary>
+    ''' Clic sur le bouton d'un Cl_Bouton (la fenêtre principale n'est pas affichée pendant les tests)
+    ''' </summary>
+    Private Shared Sub cliquer(ByVal bouton As Control)
+        GetType(Button).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(bouton.Controls(0), {EventArgs.Empty})
+    End Sub
 
     Private Shared Function valeur(ByVal requete As String) As Object
         Dim lecteur = Cl_Fonctions.ExecuterSQLRetour(Cl_Commun.base_eleve, requete, True)
@@ -79,9 +87,9 @@ Public Class Base_Tests
         Assert.True(Directory.Exists(Cl_Commun.repertoire_travail & "Collège Test" & Cl_Commun.repertoire_photos))
         Dim frm As DraneDor.Form_principale = ouvrir(fenetre.nom_nouvelle_base)
         Assert.EndsWith(" - 0691234 - Collège Test", frm.Text)
-        Assert.True(CType(membre(frm, "mnu_eleve"), ToolStripMenuItem).Enabled)
-        Assert.True(CType(membre(frm, "mnu_photos"), ToolStripMenuItem).Enabled)
-        Assert.True(CType(membre(frm, "mnu_options_statistiques"), ToolStripMenuItem).Enabled)
+        Assert.True(membre(frm, "mnu_eleve").Enabled)
+        Assert.True(membre(frm, "mnu_photos").Enabled)
+        Assert.True(membre(frm, "mnu_options_statistiques").Enabled)
         Assert.Equal(0, frm.get_objet_lst_classes().Items.Count)
         Outils.executer_avec_dialogues(Sub() frm.fermer_connexion_base_eleves())
         Assert.Null(Cl_Commun.base_eleve)
@@ -109,7 +117,7 @@ Public Class Base_Tests
                                                Return
                                            End If
                                            liste.SelectedIndex = 0
-                                           CType(dialogue.AcceptButton, Button).PerformClick()
+                                           dialogue.BeginInvoke(New Action(AddressOf CType(dialogue.AcceptButton, Button).PerformClick))
                                        End Sub)
         Assert.EndsWith(" - Ecole Ancienne", frm.Text)
         Assert.Equal("CM1", frm.get_objet_lst_classes().Text)
@@ -183,12 +191,12 @@ Public Class Base_Tests
         Outils.executer_avec_dialogues(Sub() appeler(frm, "touches_raccourci", New KeyEventArgs(Keys.PageDown)))
         Assert.Equal("Élie", membre(frm, "lbl_nom").Text)
         Assert.StartsWith("Martin, Hugo", membre(suivants, "lbl_eleves_suivants").Text)
-        Outils.executer_avec_dialogues(Sub() CType(membre(frm, "btn_eleve_dernier"), Control).Controls(0).PerformClick())
+        Outils.executer_avec_dialogues(Sub() cliquer(membre(frm, "btn_eleve_dernier")))
         Assert.Equal("Martin", membre(frm, "lbl_nom").Text)
         Assert.Equal({True, True, False, False}, actifs())
         Assert.Equal("", membre(suivants, "lbl_eleves_suivants").Text)
         Outils.executer_avec_dialogues(Sub() appeler(frm, "touches_raccourci", New KeyEventArgs(Keys.PageUp)))
-        Outils.executer_avec_dialogues(Sub() CType(membre(frm, "btn_eleve_premier"), Control).Controls(0).PerformClick())
+        Outils.executer_avec_dialogues(Sub() cliquer(membre(frm, "btn_eleve_premier")))
         Assert.Equal("Dupont", membre(frm, "lbl_nom").Text)
         suivants.Close()
         Outils.executer_avec_dialogues(Sub() frm.fermer_connexion_base_eleves())
