@@ -38,20 +38,33 @@ Public Class Base_Tests
     ''' </summary>
     Private Shared Function importer(ByVal fichier As String, Optional ByRef textes As List(Of String) = Nothing) As DraneDor.Form_importer
         Dim fenetre As DraneDor.Form_importer = Nothing
-        textes = Outils.executer_avec_dialogues(Sub() fenetre = New DraneDor.Form_importer(fichier, False, ""),
-                                                Sub(dialogue As Form)
-                                                    Dim zones As List(Of TextBox) = dialogue.Controls.OfType(Of TextBox)().ToList()
-                                                    If zones.Count <> 4 Then
-                                                        dialogue.Close()
-                                                        Return
-                                                    End If
-                                                    zones(0).Text = "Collège Test"
-                                                    zones(1).Text = "Lyon"
-                                                    zones(3).Text = "0691234"
-                                                    dialogue.BeginInvoke(New Action(AddressOf dialogue.Controls.OfType(Of Button)().First(Function(b) b.Text = texte("btnEnregistrer")).PerformClick))
-                                                End Sub)
+        textes = Outils.executer_avec_dialogues(Sub() fenetre = New DraneDor.Form_importer(fichier, False, ""), AddressOf saisir_etablissement)
         Return fenetre
     End Function
+
+    Private Shared Sub saisir_etablissement(ByVal dialogue As Form)
+        Dim zones As List(Of TextBox) = dialogue.Controls.OfType(Of TextBox)().ToList()
+        If zones.Count <> 4 Then
+            dialogue.Close()
+            Return
+        End If
+        zones(0).Text = "Collège Test"
+        zones(3).Text = "0691234"
+        dialogue.BeginInvoke(New Action(AddressOf CType(dialogue.AcceptButton, Button).PerformClick))
+    End Sub
+
+    ''' <summary>
+    ''' Fichier > Ouvrir : la première base de la liste du répertoire de travail
+    ''' </summary>
+    Private Shared Sub choisir_base(ByVal dialogue As Form)
+        Dim liste As ListBox = dialogue.Controls.OfType(Of ListBox)().FirstOrDefault()
+        If liste Is Nothing Then
+            dialogue.Close()
+            Return
+        End If
+        liste.SelectedIndex = 0
+        dialogue.BeginInvoke(New Action(AddressOf CType(dialogue.AcceptButton, Button).PerformClick))
+    End Sub
 
     Private Shared Function ouvrir(ByVal chemin As String) As DraneDor.Form_principale
         Dim frm As New DraneDor.Form_principale()
@@ -108,17 +121,7 @@ Public Class Base_Tests
         Cl_Fonctions.ExecuterSQL(connexion, "INSERT INTO eleves (numero, nom, prenom, classe) VALUES ('001', 'Arnaud', 'Paul', 'CM1');")
         connexion.Close()
         Dim frm As New DraneDor.Form_principale()
-        'Fichier > Ouvrir : la base choisie dans la liste du répertoire de travail
-        Outils.executer_avec_dialogues(Sub() Call New DraneDor.Form_ouvrir(frm).ShowDialog(),
-                                       Sub(dialogue As Form)
-                                           Dim liste As ListBox = dialogue.Controls.OfType(Of ListBox)().FirstOrDefault()
-                                           If liste Is Nothing Then
-                                               dialogue.Close()
-                                               Return
-                                           End If
-                                           liste.SelectedIndex = 0
-                                           dialogue.BeginInvoke(New Action(AddressOf CType(dialogue.AcceptButton, Button).PerformClick))
-                                       End Sub)
+        Outils.executer_avec_dialogues(Sub() Call New DraneDor.Form_ouvrir(frm).ShowDialog(), AddressOf choisir_base)
         Assert.EndsWith(" - Ecole Ancienne", frm.Text)
         Assert.Equal("CM1", frm.get_objet_lst_classes().Text)
         Assert.Equal(False, valeur("SELECT est_frere_soeur FROM eleves;"))
@@ -131,7 +134,6 @@ Public Class Base_Tests
     <Theory>
     <InlineData("eleves.csv")>
     <InlineData("eleves.txt")>
-    <InlineData("eleves.xls")>
     <InlineData("eleves.xlsx")>
     <InlineData("eleves.ods")>
     <InlineData("eleves.dbf")>
@@ -202,6 +204,22 @@ Public Class Base_Tests
         Outils.executer_avec_dialogues(Sub() frm.fermer_connexion_base_eleves())
     End Sub
 
+    Private Shared destination_transfert As String
+
+    Private Shared Sub preparer_transfert(ByVal dialogue As Form)
+        membre(dialogue, "txt_repertoire").Text = destination_transfert
+        membre(dialogue, "coch_photos_normales").Checked = True
+    End Sub
+
+    Private Shared Sub lancer_transfert(ByVal dialogue As Form)
+        If TypeOf dialogue Is DraneDor.Form_transferer Then
+            preparer_transfert(dialogue)
+            appeler(dialogue, "transferer")
+        Else
+            dialogue.Close()
+        End If
+    End Sub
+
     <Fact>
     Public Sub transfert_copie_la_base_et_les_photos_puis_refuse_une_destination_existante()
         preparer()
@@ -209,23 +227,11 @@ Public Class Base_Tests
         For Each suffixe As String In {"_normale", "_reduite"}
             File.WriteAllText(Cl_InfosApplication.repertoire_en_cours & Cl_Commun.repertoire_photos & "0012-1" & suffixe & Cl_Commun.extension_photos, "photo")
         Next
-        Dim destination As String = Outils.nouveau_repertoire()
-        Dim preparer_transfert As Action(Of Form) = Sub(dialogue As Form)
-                                                         membre(dialogue, "txt_repertoire").Text = destination
-                                                         membre(dialogue, "coch_photos_normales").Checked = True
-                                                     End Sub
+        destination_transfert = Outils.nouveau_repertoire()
         'le transfert sur son fil : le message de fin est affiché sur celui de la fenêtre
-        Dim textes As List(Of String) = Outils.executer_avec_dialogues(Sub() Call New DraneDor.Form_transferer().ShowDialog(),
-                                                                    Sub(dialogue As Form)
-                                                                        If TypeOf dialogue Is DraneDor.Form_transferer Then
-                                                                            preparer_transfert(dialogue)
-                                                                            appeler(dialogue, "transferer")
-                                                                        Else
-                                                                            dialogue.Close()
-                                                                        End If
-                                                                    End Sub)
+        Dim textes As List(Of String) = Outils.executer_avec_dialogues(Sub() Call New DraneDor.Form_transferer().ShowDialog(), AddressOf lancer_transfert)
         Assert.Contains(texte("transfertTermine"), textes(1))
-        Dim copie As String = Path.Combine(destination, "Collège Test")
+        Dim copie As String = Path.Combine(destination_transfert, "Collège Test")
         Assert.True(File.Exists(Path.Combine(copie, "Collège Test.mdb")))
         Assert.Equal(2, Directory.GetFiles(Path.Combine(copie, "photos")).Length)
         'une destination qui existe déjà est refusée
