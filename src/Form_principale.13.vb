@@ -228,7 +228,7 @@ Partial Public Class Form_principale
                     chemin_photo = eleve.get_chemin_photo(Cl_Commun.TypePhoto.fidentite, 1)
                 End If
                 If File.Exists(chemin_photo) Then
-                    Dim tmp = New Bitmap(chemin_photo)
+                    Dim tmp = Image.FromStream(New MemoryStream(File.ReadAllBytes(chemin_photo)))
                     Dim hauteur_param = ""
                     Dim largeur_param = ""
                     Dim hauteur = tmp.Height

@@ -144,8 +144,11 @@ Namespace Global.TrombinoCommun
         Public Shared police_listes As String = "Arial"
         Public Shared taille_polices_listes As Integer = 5
         Public Shared espace_entre_labels_nom_prenom As Integer = 20
-        Public Shared ReadOnly largeur_page_A4_mm As Double = 210
-        Public Shared ReadOnly hauteur_page_A4_mm As Double = 297
+        ''' <summary>
+        ''' Côtés de la feuille A4 couchée (paysage) : les appelants les échangent pour le portrait
+        ''' </summary>
+        Public Shared ReadOnly largeur_page_A4_mm As Double = 297
+        Public Shared ReadOnly hauteur_page_A4_mm As Double = 210
         ''' <summary>
         ''' Nombre de pixels (au centième de pouce de l'impression) par millimètre
         ''' </summary>

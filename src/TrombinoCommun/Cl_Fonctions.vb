@@ -136,16 +136,32 @@ Namespace Global.TrombinoCommun
             Return CInt(mm * ratio_mm_pixel)
         End Function
 
+        ''' <summary>
+        ''' Taille de police d'une liste : la taille prévue, ajustée du réglage de taille des polices des listes
+        ''' (taille_reference ; 5 est la taille normale), au moins 1
+        ''' </summary>
         Public Shared Function get_taille_police(ByVal taille As Integer, ByVal taille_reference As Integer) As Integer
-            Throw New NotImplementedException("Printing: trombinoscopes, class lists, all pupils, homonyms")
+            Return Math.Max(taille + taille_reference - 5, 1)
         End Function
 
+        ''' <summary>
+        ''' Indique si un élève de la classe ("" : toutes les classes), du numéro et du nom donnés ("" : tous) a sa photo normale
+        ''' </summary>
         Public Shared Function existe_photos_normales(ByVal nom_classe As String, ByVal numero As String, ByVal connexion As OleDbConnection, ByVal nom As String) As Boolean
-            Throw New NotImplementedException("Printing: trombinoscopes, class lists, all pupils, homonyms")
+            Return existe_photos(TypePhoto.NORMALE, nom_classe, numero, connexion, nom)
         End Function
 
+        ''' <summary>
+        ''' Indique si un élève de la classe ("" : toutes les classes), du numéro et du nom donnés ("" : tous) a sa photo réduite
+        ''' </summary>
         Public Shared Function existe_photos_reduites(ByVal nom_classe As String, ByVal numero As String, ByVal connexion As OleDbConnection, ByVal nom As String) As Boolean
-            Throw New NotImplementedException("Printing: trombinoscopes, class lists, all pupils, homonyms")
+            Return existe_photos(TypePhoto.REDUITE, nom_classe, numero, connexion, nom)
+        End Function
+
+        Private Shared Function existe_photos(ByVal type_photo As TypePhoto, ByVal nom_classe As String, ByVal numero As String, ByVal connexion As OleDbConnection, ByVal nom As String) As Boolean
+            Dim eleves As New Cl_Eleves
+            eleves.ChargerElevesClasses(If(nom_classe = "", New List(Of String), New List(Of String) From {nom_classe}), If(connexion, base_eleve), Cl_Eleve.champ.AUCUN, Cl_Eleve.champ.AUCUN, Cl_Eleve.champ.AUCUN)
+            Return eleves.Any(Function(e) (numero = "" OrElse e.numero = numero) AndAlso (nom = "" OrElse e.nom = nom) AndAlso IO.File.Exists(e.get_chemin_photo(type_photo, 1)))
         End Function
 #End Region
 
