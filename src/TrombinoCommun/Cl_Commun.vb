@@ -153,7 +153,12 @@ Namespace Global.TrombinoCommun
         ''' Nombre de pixels (au centième de pouce de l'impression) par millimètre
         ''' </summary>
         Public Shared ReadOnly ratio_mm_pixel As Double = 100 / 25.4
-        Public Shared ReadOnly ratio_hauteur_largeur_cellule As Double = 1.3
+        ''' <summary>
+        ''' Le nombre de colonnes d'un trombinoscope est la racine du nombre d'élèves par page divisée par ce
+        ''' rapport (corrigé du format de la feuille en portrait) : 0,7 donne sur A4 des cellules à peu près
+        ''' aussi hautes que larges, la photo au-dessus du nom
+        ''' </summary>
+        Public Shared ReadOnly ratio_hauteur_largeur_cellule As Double = 0.7
         Public Shared ReadOnly marge_gauche_droite_impression As Integer = 40
         Public Shared ReadOnly marge_haut_bas_impression As Integer = 40
         Public Shared ReadOnly marge_horizontale_entre_cellules As Integer = 10

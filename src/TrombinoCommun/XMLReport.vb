@@ -18,6 +18,10 @@ Namespace Global.TrombinoCommun
         Public ReadOnly pages As List(Of XElement)
         Public ReadOnly document_impression As New PrintDocument
         Private page_en_cours As Integer
+        ''' <summary>
+        ''' Réduction des textes sur l'imprimante sous Mono (voir dessiner_cellule)
+        ''' </summary>
+        Private echelle_texte As Single = 1
 #End Region
 
 #Region "Constructeur"
@@ -37,8 +41,8 @@ Namespace Global.TrombinoCommun
                     hauteur_page = largeur
                 End If
             End If
-            document_impression.DefaultPageSettings.PaperSize = New PaperSize("A4", Math.Min(largeur_page, hauteur_page), Math.Max(largeur_page, hauteur_page))
-            document_impression.DefaultPageSettings.Landscape = largeur_page > hauteur_page
+            'la feuille est donnée déjà tournée : l'aperçu de Mono ne tient pas compte de Landscape
+            document_impression.DefaultPageSettings.PaperSize = New PaperSize(If(largeur_page > hauteur_page, "Paysage", "Portrait"), largeur_page, hauteur_page)
             AddHandler document_impression.BeginPrint, Sub(sender As Object, e As PrintEventArgs) page_en_cours = 0
             AddHandler document_impression.PrintPage, AddressOf imprimer_page
 
@@ -54,7 +58,17 @@ Namespace Global.TrombinoCommun
         Private Sub afficher_apercu()
             Using apercu As New PrintPreviewDialog
                 apercu.Document = document_impression
-                apercu.WindowState = FormWindowState.Maximized
+                apercu.Size = Screen.PrimaryScreen.WorkingArea.Size
+                'le bouton Imprimer de l'aperçu de Mono (une ToolBar, le bouton de Tag 0) n'imprime rien : il imprime ici sur l'imprimante,
+                'l'aperçu ayant laissé au document son contrôleur d'aperçu
+                For Each barre As ToolBar In apercu.Controls.OfType(Of ToolBar)()
+                    AddHandler barre.ButtonClick, Sub(sender As Object, e As ToolBarButtonClickEventArgs)
+                                                      If Equals(e.Button.Tag, 0) Then
+                                                          document_impression.PrintController = New StandardPrintController
+                                                          document_impression.Print()
+                                                      End If
+                                                  End Sub
+                Next
                 apercu.ShowDialog()
             End Using
         End Sub
@@ -63,6 +77,7 @@ Namespace Global.TrombinoCommun
 #Region "Pages"
         Private Sub imprimer_page(ByVal sender As Object, ByVal e As PrintPageEventArgs)
             Try
+                echelle_texte = If(Type.GetType("Mono.Runtime") IsNot Nothing AndAlso Not document_impression.PrintController.IsPreview, 72 / 100, 1)
                 dessiner_page(e.Graphics, page_en_cours, e.PageBounds.Size)
             Catch ex As Exception
                 Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("erreurAffichageListeEleves"), ex.Message, "imprimer_page", "XMLReport", True)
@@ -195,9 +210,16 @@ Namespace Global.TrombinoCommun
                 Dim x As Single = rect.X + position(cellule, "halign", rect.Width, tailles(i).Width)
                 Dim element As XElement = TryCast(elements(i), XElement)
                 If element Is Nothing OrElse element.Name = "font" Then
+                    'à l'impression sous Mono, un texte dans un rectangle ou découpé n'apparaît pas, et le point donné à
+                    'DrawString et la taille du texte sont comptés 100/72 fois : le texte est écrit en (0, 0) d'un repère
+                    'déplacé en (x, y) et réduit d'autant
+                    Dim etat = g.Save()
+                    g.TranslateTransform(x, y)
+                    g.ScaleTransform(echelle_texte, echelle_texte)
                     Using police As Font = get_police(element), format As New StringFormat(StringFormatFlags.NoWrap)
-                        g.DrawString(texte(elements(i)), police, Brushes.Black, New RectangleF(x, y, Math.Max(rect.Right - x, 0), tailles(i).Height), format)
+                        g.DrawString(texte(elements(i)), police, Brushes.Black, 0, 0, format)
                     End Using
+                    g.Restore(etat)
                 ElseIf element.Name = "img" Then
                     dessiner_image(g, element, New RectangleF(x, y, tailles(i).Width, tailles(i).Height))
                 ElseIf element.Name = "table" Then
