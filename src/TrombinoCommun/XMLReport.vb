@@ -22,6 +22,10 @@ Namespace Global.TrombinoCommun
         ''' Réduction des textes sur l'imprimante sous Mono (voir dessiner_cellule)
         ''' </summary>
         Private echelle_texte As Single = 1
+        ''' <summary>
+        ''' Réduction des pages du document pour que toutes ses tables tiennent dans la zone imprimable (0 : à calculer)
+        ''' </summary>
+        Private echelle As Single
 #End Region
 
 #Region "Constructeur"
@@ -43,7 +47,10 @@ Namespace Global.TrombinoCommun
             End If
             'la feuille est donnée déjà tournée : l'aperçu de Mono ne tient pas compte de Landscape
             document_impression.DefaultPageSettings.PaperSize = New PaperSize(If(largeur_page > hauteur_page, "Paysage", "Portrait"), largeur_page, hauteur_page)
-            AddHandler document_impression.BeginPrint, Sub(sender As Object, e As PrintEventArgs) page_en_cours = 0
+            AddHandler document_impression.BeginPrint, Sub(sender As Object, e As PrintEventArgs)
+                                                           page_en_cours = 0
+                                                           echelle = 0
+                                                       End Sub
             AddHandler document_impression.PrintPage, AddressOf imprimer_page
 
             'les trombinoscopes sont préparés hors du fil de la fenêtre principale : l'aperçu s'ouvre sur son fil
@@ -94,18 +101,19 @@ Namespace Global.TrombinoCommun
                 Exit Sub
             End If
             Dim zone As New RectangleF(Cl_Commun.marge_gauche_droite_impression, Cl_Commun.marge_haut_bas_impression, taille_page.Width - 2 * Cl_Commun.marge_gauche_droite_impression, taille_page.Height - 2 * Cl_Commun.marge_haut_bas_impression)
-            Dim tables As List(Of XElement) = pages(numero_page).Elements("table").ToList()
-            Dim tailles As List(Of SizeF) = tables.Select(Function(t) mesurer_table(g, t, zone.Width).Item3).ToList()
-            Dim echelle As Single = 1
-            For Each taille As SizeF In tailles
-                echelle = Math.Min(echelle, Math.Min(zone.Width / Math.Max(taille.Width, 1), zone.Height / Math.Max(taille.Height, 1)))
-            Next
+            If echelle = 0 Then
+                'une seule réduction pour tout le document : celle de la page dont une table déborde le plus
+                echelle = Math.Min(1, pages.Min(Function(p) p.Elements("table").Select(Function(t) mesurer_table(g, t, zone.Width).Item3).Select(Function(t) Math.Min(zone.Width / Math.Max(t.Width, 1), zone.Height / Math.Max(t.Height, 1))).DefaultIfEmpty(1).Min()))
+            End If
+            Dim largeur As Single = zone.Width / echelle
+            Dim hauteur As Single = zone.Height / echelle
 
             Dim etat = g.Save()
             g.TranslateTransform(zone.X, zone.Y)
             g.ScaleTransform(echelle, echelle)
-            For i As Integer = 0 To tables.Count - 1
-                dessiner_table(g, tables(i), position(tables(i), "halign", zone.Width / echelle, tailles(i).Width), position(tables(i), "valign", zone.Height / echelle, tailles(i).Height), zone.Width / echelle)
+            For Each table As XElement In pages(numero_page).Elements("table")
+                Dim taille As SizeF = mesurer_table(g, table, largeur).Item3
+                dessiner_table(g, table, position(table, "halign", largeur, taille.Width), position(table, "valign", hauteur, taille.Height), largeur)
             Next
             g.Restore(etat)
 
