@@ -54,7 +54,7 @@ Namespace Global.TrombinoCommun
             AddHandler document_impression.PrintPage, AddressOf imprimer_page
 
             'les trombinoscopes sont préparés hors du fil de la fenêtre principale : l'aperçu s'ouvre sur son fil
-            Dim fenetre As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault()
+            Dim fenetre As Form = Application.OpenForms.OfType(Of Form_principale)().FirstOrDefault()
             If fenetre IsNot Nothing AndAlso fenetre.InvokeRequired Then
                 fenetre.Invoke(New MethodInvoker(AddressOf afficher_apercu))
             Else
