@@ -332,7 +332,7 @@ Partial Public Class Form_principale
 
             If dr.Read Then
                 max_num_auto = dr.Item("max_num").ToString()
-                lst_eleves.SelectedValue = max_num_auto
+                lst_eleves.SelectedValue = CLng(max_num_auto)
             End If
 
             dr.Close()
