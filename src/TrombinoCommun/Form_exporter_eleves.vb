@@ -17,25 +17,24 @@ Namespace Global.TrombinoCommun
 #Region "NEW"
         Public Sub New(ByVal frm_principale_param As Form_principale, ByVal infos_application As Cl_InfosApplication)
             Me.Name = "Form_exporter_eleves"
-            Me.Text = Cl_Commun.langue.get_texte("titreExporter") & " - " & infos_application.titre_application
+            Me.Text = Cl_Commun.langue.get_texte("menuEleveExporter").Replace("&", "").Replace("...", "") & " - " & infos_application.titre_application
             Me.FormBorderStyle = FormBorderStyle.FixedToolWindow
             Me.StartPosition = FormStartPosition.CenterParent
             Me.BackColor = Color.FromArgb(226, 239, 255)
-            Me.ClientSize = New Size(440, 110)
+            Me.ClientSize = New Size(440, 84)
 
-            Dim lbl_fichier As New Label With {.Text = Cl_Commun.langue.get_texte("menuEleveExporter").Replace("&", ""), .Location = New Point(8, 10), .Size = New Size(424, 18), .BackColor = Color.Transparent}
-            txt_fichier.SetBounds(8, 34, 320, 20)
+            txt_fichier.SetBounds(8, 12, 320, 20)
             txt_fichier.Text = IO.Path.Combine(If(Cl_InfosApplication.repertoire_en_cours, ""), "eleves.csv")
-            btn_parcourir.SetBounds(336, 32, 96, 26)
-            btn_annuler.SetBounds(8, 74, 120, 26)
-            btn_exporter.SetBounds(312, 74, 120, 26)
+            btn_parcourir.SetBounds(336, 10, 96, 26)
+            btn_annuler.SetBounds(8, 50, 120, 26)
+            btn_exporter.SetBounds(312, 50, 120, 26)
             btn_parcourir.Texte = Cl_Commun.langue.get_texte("parcourir")
             btn_annuler.Texte = Cl_Commun.langue.get_texte("annuler")
-            btn_exporter.Texte = Cl_Commun.langue.get_texte("btnExporter")
+            btn_exporter.Texte = Cl_Commun.langue.get_texte("btnEnregistrer")
             For Each bouton As Cl_Bouton In {btn_parcourir, btn_annuler, btn_exporter}
                 bouton.initialiser()
             Next
-            Me.Controls.AddRange({lbl_fichier, txt_fichier, btn_parcourir, btn_annuler, btn_exporter})
+            Me.Controls.AddRange({txt_fichier, btn_parcourir, btn_annuler, btn_exporter})
         End Sub
 #End Region
 

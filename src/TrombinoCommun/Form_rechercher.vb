@@ -39,8 +39,8 @@ Namespace Global.TrombinoCommun
             Me.ClientSize = New Size(420, 320)
 
             Dim lbl_recherche As New Label With {.Text = Cl_Commun.langue.get_texte("rechercherEleve"), .Location = New Point(8, 10), .Size = New Size(404, 18), .BackColor = Color.Transparent}
-            txt_recherche.SetBounds(8, 34, 276, 20)
-            btn_rechercher.SetBounds(292, 32, 120, 26)
+            txt_recherche.SetBounds(8, 34, 236, 20)
+            btn_rechercher.SetBounds(252, 32, 160, 26)
             lst_resultats.SetBounds(8, 66, 404, 206)
             btn_annuler.SetBounds(8, 284, 120, 26)
             btn_selectionner.SetBounds(292, 284, 120, 26)
