@@ -66,9 +66,10 @@ Public Class Fiches_Tests
     End Function
 
     Private Shared Function valeur(ByVal requete As String) As String
-        Using commande As New OleDb.OleDbCommand(requete, Cl_Commun.base_eleve)
-            Return Convert.ToString(commande.ExecuteScalar())
-        End Using
+        Dim lecteur = Cl_Fonctions.ExecuterSQLRetour(Cl_Commun.base_eleve, requete, True)
+        lecteur.Read()
+        valeur = Convert.ToString(lecteur.Item(0))
+        lecteur.Close()
     End Function
 
     Private Shared Function texte(ByVal cle As String) As String
@@ -86,6 +87,7 @@ Public Class Fiches_Tests
         Outils.executer_avec_dialogues(Sub() recherche.selectionner_eleve(recherche.eleves_trouves(0)))
         Assert.Equal("6A", frm.get_objet_lst_classes().SelectedValue)
         Assert.Equal(recherche.eleves_trouves(0).num_auto, frm.get_objet_lst_eleves().SelectedValue)
+        recherche = New Form_rechercher(frm)
         recherche.rechercher("jean dup")
         Assert.Single(recherche.eleves_trouves)
         recherche.Controls.OfType(Of TextBox)().First().Text = "xyz"
