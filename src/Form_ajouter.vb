@@ -42,11 +42,11 @@ Public Class Form_ajouter
         Next
         Me.Controls.AddRange(saisies)
         btn_generer_numero.SetBounds(204, 96, 124, 26)
-        btn_annuler.SetBounds(40, 190, 110, 26)
-        btn_ajouter.SetBounds(210, 190, 110, 26)
+        btn_annuler.SetBounds(24, 190, 130, 26)
+        btn_ajouter.SetBounds(206, 190, 130, 26)
         btn_generer_numero.Texte = Cl_Commun.langue.get_texte("btnGenererNumero")
         btn_annuler.Texte = Cl_Commun.langue.get_texte("annuler")
-        btn_ajouter.Texte = Cl_Commun.langue.get_texte("menuEleveAjouter").Replace("&", "")
+        btn_ajouter.Texte = Cl_Commun.langue.get_texte("titreajouterEleve")
         For Each bouton As Cl_Bouton In {btn_generer_numero, btn_annuler, btn_ajouter}
             bouton.initialiser()
         Next

@@ -36,21 +36,20 @@ Namespace Global.TrombinoCommun
             Me.FormBorderStyle = FormBorderStyle.FixedToolWindow
             Me.StartPosition = FormStartPosition.CenterParent
             Me.BackColor = Color.FromArgb(226, 239, 255)
-            Me.ClientSize = New Size(420, 320)
+            Me.ClientSize = New Size(420, 296)
 
-            Dim lbl_recherche As New Label With {.Text = Cl_Commun.langue.get_texte("rechercherEleve"), .Location = New Point(8, 10), .Size = New Size(404, 18), .BackColor = Color.Transparent}
-            txt_recherche.SetBounds(8, 34, 236, 20)
-            btn_rechercher.SetBounds(252, 32, 160, 26)
-            lst_resultats.SetBounds(8, 66, 404, 206)
-            btn_annuler.SetBounds(8, 284, 120, 26)
-            btn_selectionner.SetBounds(292, 284, 120, 26)
-            btn_rechercher.Texte = Cl_Commun.langue.get_texte("titreRechercher")
+            txt_recherche.SetBounds(8, 12, 236, 20)
+            btn_rechercher.SetBounds(252, 10, 160, 26)
+            lst_resultats.SetBounds(8, 44, 404, 206)
+            btn_annuler.SetBounds(8, 260, 120, 26)
+            btn_selectionner.SetBounds(292, 260, 120, 26)
+            btn_rechercher.Texte = Cl_Commun.langue.get_texte("rechercherEleve")
             btn_selectionner.Texte = "OK"
             btn_annuler.Texte = Cl_Commun.langue.get_texte("annuler")
             For Each bouton As Cl_Bouton In {btn_rechercher, btn_selectionner, btn_annuler}
                 bouton.initialiser()
             Next
-            Me.Controls.AddRange({lbl_recherche, txt_recherche, btn_rechercher, lst_resultats, btn_annuler, btn_selectionner})
+            Me.Controls.AddRange({txt_recherche, btn_rechercher, lst_resultats, btn_annuler, btn_selectionner})
         End Sub
 #End Region
 
