@@ -169,7 +169,7 @@ Public Class Base_Tests
         Assert.Contains(texte("importAucunEleve"), textes(0))
         Assert.False(importer(Path.Combine(repertoire, "inconnu.csv"), textes).est_importation_ok())
         Assert.Single(textes)
-        Assert.Contains(texte("erreurOuvertureImportationBDDEleve") & " | " & texte("importColonnesInconnues"), textes(0))
+        Assert.Contains(texte("erreurOuvertureImportationBDDEleve") & vbCrLf & vbCrLf & texte("importColonnesInconnues"), textes(0))
         Assert.Empty(Directory.GetDirectories(Cl_Commun.repertoire_travail))
     End Sub
 
