@@ -87,6 +87,11 @@ Namespace Global.TrombinoCommun
         ''' </summary>
         Public Shared ReadOnly site_calrovio As String = System.Configuration.ConfigurationManager.AppSettings("site")
         Public Shared ReadOnly email_support As String = System.Configuration.ConfigurationManager.AppSettings("email_support")
+        ''' <summary>
+        ''' Adresse qui répond la dernière version publiée, et adresse de réception des journaux de diagnostic
+        ''' </summary>
+        Public Shared adresse_mise_a_jour As String = System.Configuration.ConfigurationManager.AppSettings("adresse_mise_a_jour")
+        Public Shared adresse_envoi_debug As String = System.Configuration.ConfigurationManager.AppSettings("adresse_envoi_debug")
 #End Region
 
 #Region "Paramètres utilisateur"
@@ -144,13 +149,21 @@ Namespace Global.TrombinoCommun
         Public Shared police_listes As String = "Arial"
         Public Shared taille_polices_listes As Integer = 5
         Public Shared espace_entre_labels_nom_prenom As Integer = 20
-        Public Shared ReadOnly largeur_page_A4_mm As Double = 210
-        Public Shared ReadOnly hauteur_page_A4_mm As Double = 297
+        ''' <summary>
+        ''' Côtés de la feuille A4 couchée (paysage) : les appelants les échangent pour le portrait
+        ''' </summary>
+        Public Shared ReadOnly largeur_page_A4_mm As Double = 297
+        Public Shared ReadOnly hauteur_page_A4_mm As Double = 210
         ''' <summary>
         ''' Nombre de pixels (au centième de pouce de l'impression) par millimètre
         ''' </summary>
         Public Shared ReadOnly ratio_mm_pixel As Double = 100 / 25.4
-        Public Shared ReadOnly ratio_hauteur_largeur_cellule As Double = 1.3
+        ''' <summary>
+        ''' Le nombre de colonnes d'un trombinoscope est la racine du nombre d'élèves par page divisée par ce
+        ''' rapport (corrigé du format de la feuille en portrait) : 0,7 donne sur A4 des cellules à peu près
+        ''' aussi hautes que larges, la photo au-dessus du nom
+        ''' </summary>
+        Public Shared ReadOnly ratio_hauteur_largeur_cellule As Double = 0.7
         Public Shared ReadOnly marge_gauche_droite_impression As Integer = 40
         Public Shared ReadOnly marge_haut_bas_impression As Integer = 40
         Public Shared ReadOnly marge_horizontale_entre_cellules As Integer = 10
