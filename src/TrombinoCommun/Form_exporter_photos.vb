@@ -20,7 +20,7 @@ Namespace Global.TrombinoCommun
         Private ReadOnly coch_sous_repertoire As New CheckBox With {.Location = New Point(200, 376), .Size = New Size(420, 22)}
         Private ReadOnly txt_repertoire As New TextBox With {.Location = New Point(12, 408), .Size = New Size(500, 22)}
         Private WithEvents btn_parcourir As New Button With {.Location = New Point(520, 406), .Size = New Size(100, 26)}
-        Private WithEvents btn_exporter As New Button With {.Location = New Point(400, 446), .Size = New Size(106, 28)}
+        Private WithEvents btn_exporter As New Button With {.Location = New Point(356, 446), .Size = New Size(150, 28)}
         Private WithEvents btn_annuler As New Button With {.Location = New Point(514, 446), .Size = New Size(106, 28)}
         ''' <summary>
         ''' Dernier export : les suppressions de photos y sont répercutées (supprimer_photos_draratro)
@@ -105,7 +105,7 @@ Namespace Global.TrombinoCommun
                 lbl_format.Text = Cl_Commun.langue.get_texte("formatNomPhotos")
                 coch_sous_repertoire.Text = Cl_Commun.langue.get_texte("sousRepertoireParClasse")
                 btn_parcourir.Text = Cl_Commun.langue.get_texte("parcourir")
-                btn_exporter.Text = Cl_Commun.langue.get_texte("btnExporter")
+                btn_exporter.Text = Cl_Commun.langue.get_texte("titreExporter")
                 btn_annuler.Text = Cl_Commun.langue.get_texte("annuler")
                 lst_classes.Items.Clear()
                 lst_classes.Items.AddRange(New Cl_Eleves().GetClasses(Cl_Commun.base_eleve, Nothing).ToArray())
