@@ -1,4 +1,4 @@
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+<Assembly: CollectionBehavior(DisableTestParallelization:=True, MaxParallelThreads:=1)>
 
 ''' <summary>
 ''' Préparation commune des tests : l'état partagé du programme tel que Form_principale le met en place
