@@ -6,17 +6,89 @@ Partial Public Class Form_principale
 #Region "appareil photo"
 
     ''' <summary>
-    ''' Ferme la connexion à l'appareil photo (rien pour l'instant : rempli par « Camera: connect, tethered capture (MTP and WIA), watched folder, auto-advance »)
+    ''' Ferme la connexion à l'appareil photo (MTP ou WIA)
     ''' </summary>
     Private Sub fermer_connexion_appareil(ByVal afficher_etat As Boolean)
+        Try
+            'appareil MTP
+            If Cl_Commun.wpd_command IsNot Nothing Then
+                RemoveHandler Cl_Commun.wpd_command.MtpEvent, AddressOf callback_appareil_photo_wpd
+                Cl_Commun.wpd_command.Close()
+                Cl_Commun.wpd_command = Nothing
+            End If
+            'appareil WIA
+            If Cl_Commun.handle_appareil_photo IsNot Nothing Then
+                wiaManager.UnregisterEvent(WIA.EventID.wiaEventItemCreated, Cl_Commun.handle_appareil_photo.DeviceID)
+                Cl_Commun.handle_appareil_photo = Nothing
+            End If
+        Catch ex As Exception
+            Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("erreurFermetureConnectionAppareil"), ex.Message, "fermer_connexion_appareil", Me.Name, True)
+        End Try
     End Sub
 
+    ''' <summary>
+    ''' Pré-détection : liste les périphériques branchés puis lance la détection
+    ''' </summary>
     Private Sub pre_detecter_appareil_delegate()
-        Throw New NotImplementedException("Camera: connect, tethered capture (MTP and WIA), watched folder, auto-advance")
+        Try
+            'pre_detecter_appareil a vidé le répertoire surveillé : on arrête sa surveillance
+            If Cl_Commun.thread_chemin_appareil_photo IsNot Nothing Then Cl_Commun.thread_chemin_appareil_photo.Abort()
+            listePeripheriques = New Peripheriques()
+            detecter_appareil()
+        Catch ex As Exception
+            afficher_erreur_connection_appareil()
+            Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("erreurDetectionAppareilPhotos"), ex.Message, "pre_detecter_appareil_delegate", Me.Name, True)
+        End Try
     End Sub
 
+    ''' <summary>
+    ''' Détection automatique : connexion au premier périphérique MTP, sinon au premier appareil WIA
+    ''' </summary>
     Private Sub detecter_appareil_delegate()
-        Throw New NotImplementedException("Camera: connect, tethered capture (MTP and WIA), watched folder, auto-advance")
+        Try
+            If listePeripheriques.connecter() Then
+                'appareil MTP : ses événements arrivent dans callback_appareil_photo_wpd
+                AddHandler Cl_Commun.wpd_command.MtpEvent, AddressOf callback_appareil_photo_wpd
+                Cl_Commun.thread_test_connexion_wpd = New Threading.Thread(AddressOf tester_connexion_wpd_active) With {.IsBackground = True}
+                Cl_Commun.thread_test_connexion_wpd.Start()
+            Else
+                'appareil WIA : ses nouvelles photos arrivent dans wiaManager_OnEvent
+                For Each infos_appareil As WIA.DeviceInfo In wiaManager.DeviceInfos
+                    Cl_Commun.handle_appareil_photo = infos_appareil.Connect()
+                    wiaManager.RegisterEvent(WIA.EventID.wiaEventItemCreated, infos_appareil.DeviceID)
+                    Exit For
+                Next
+            End If
+            If listePeripheriques.APreipheriqueConnecte() Or Cl_Commun.handle_appareil_photo IsNot Nothing Then
+                btn_appareil.Text = Cl_Commun.langue.get_texte("appareilConnecte")
+                btn_appareil.BackColor = Cl_Commun.couleur_detection_ok
+            Else
+                afficher_erreur_connection_appareil()
+            End If
+            selectionner_liste_eleves()
+        Catch ex As Exception
+            afficher_erreur_connection_appareil()
+            Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("erreurDetectionAppareilPhotos"), ex.Message, "detecter_appareil_delegate", Me.Name, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Nouvelle photo sur l'appareil WIA : elle est recopiée en arrière-plan pour l'élève sélectionné
+    ''' </summary>
+    Private Sub wiaManager_OnEvent(ByVal EventID As String, ByVal DeviceID As String, ByVal ItemID As String) Handles wiaManager.OnEvent
+        Try
+            If EventID = WIA.EventID.wiaEventItemCreated And Cl_Commun.handle_appareil_photo IsNot Nothing And TrombinoCommun.Cl_Commun.base_eleve IsNot Nothing Then
+                If TrombinoCommun.Cl_Commun.infos_application.est_demo And Cl_Commun.nb_photos_prises >= Cl_Commun.nb_photos_prises_max Then
+                    Cl_Fonctions.affiche_information(TrombinoCommun.Cl_Commun.langue.get_texte("versionDeDemoDe") & " " & TrombinoCommun.Cl_Commun.infos_application.titre_application & " " & TrombinoCommun.Cl_Commun.langue.get_texte("nePermetPasPlusDe") & " " & CStr(Cl_Commun.nb_photos_prises_max) & " " & TrombinoCommun.Cl_Commun.langue.get_texte("photos"), "wiaManager_OnEvent", Me.Name)
+                Else
+                    Dim recopier_photo As New delegate_type_recopier_photo(AddressOf recopier_photo_delegate_asynchrone)
+                    recopier_photo.BeginInvoke(Cl_Commun.handle_appareil_photo.GetItem(ItemID), get_eleve_selectionne(), AddressOf recopier_photo_callback, recopier_photo)
+                    Cl_Commun.nb_photos_prises = Cl_Commun.nb_photos_prises + 1
+                End If
+            End If
+        Catch ex As Exception
+            Cl_Fonctions.affiche_erreur(TrombinoCommun.Cl_Commun.langue.get_texte("erreurCapturePhoto"), ex.Message, "wiaManager_OnEvent", Me.Name, True)
+        End Try
     End Sub
 
 #End Region

@@ -17,7 +17,7 @@ Partial Public Class Form_principale
                 ' InStr returns 0 only when the working directory path does not occur anywhere in
                 ' the chosen path. This means the camera folder may be neither the working
                 ' directory nor any folder under it.
-                If InStr(dlg_repertoire_photos.SelectedPath, Cl_Commun.repertoire_travail) = 0 Then
+                If InStr(dlg_repertoire_photos.SelectedPath.Replace("\", "/"), Cl_Commun.repertoire_travail.Replace("\", "/")) = 0 Then
                     Cl_Commun.chemin_appareil_photo = dlg_repertoire_photos.SelectedPath
 
                     Logger.info(Name, "detecter_appareil_complement", "Cl_Commun.chemin_appareil_photo= " & Cl_Commun.chemin_appareil_photo, Logger.TypeLog.INFO)
