@@ -16,7 +16,7 @@ Partial Public Class Form_principale
         Try
             If File.Exists(chemin_photo) Then
                 Logger.info(Me.Name, "modifier_photo", "chemin_photo=" & chemin_photo, Logger.TypeLog.INFO)
-                Dim bm As Bitmap = New System.Drawing.Bitmap(chemin_photo)
+                Dim bm As Bitmap = Image.FromStream(New MemoryStream(File.ReadAllBytes(chemin_photo)))
 
                 Dim bm_final As Bitmap
                 ' qualite is both the scale percentage and the JPEG quality. For example,
@@ -39,6 +39,7 @@ Partial Public Class Form_principale
                     End If
                 End If
 
+                Try
                 ' Drawing onto a new Bitmap carries no metadata, so the source's property items
                 ' are copied over one by one.
                 For Each propItem As System.Drawing.Imaging.PropertyItem In bm.PropertyItems
@@ -69,6 +70,10 @@ Partial Public Class Form_principale
                     propertyItem.Value = tb_bytes
                     bm_final.SetPropertyItem(propertyItem)
                 End If
+
+                Catch ex_meta As NotSupportedException
+                    'sous Mono (libgdiplus), SetPropertyItem n'est pas pris en charge : la photo est enregistrée sans ses métadonnées
+                End Try
 
                 ' bm must be disposed before the FileStream opens. GDI+ keeps the source file
                 ' locked while the Bitmap lives, and FileMode.Create truncates that same file.

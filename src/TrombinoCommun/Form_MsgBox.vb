@@ -38,6 +38,8 @@ Namespace Global.TrombinoCommun
                     Controls.Add(btn)
                 End If
             Next
+            'sous Mono, une boîte modale ouverte par un thread secondaire lit le handle de la fenêtre principale
+            Control.CheckForIllegalCrossThreadCalls = False
             Me.ShowDialog()
         End Sub
 
