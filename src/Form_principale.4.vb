@@ -63,7 +63,7 @@ Partial Public Class Form_principale
             ' The Bitmap constructor throws when the file is missing. The check leaves the button
             ' without an image instead of aborting the whole load.
             If System.IO.File.Exists(Application.StartupPath & repertoire_images & nom_img_nouvelle_fenetre) Then
-                btn_eleves_suivants_nouvelle_fenetre.Image = New Bitmap(Application.StartupPath & repertoire_images & nom_img_nouvelle_fenetre)
+                btn_eleves_suivants_nouvelle_fenetre.Image = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(Application.StartupPath & repertoire_images & nom_img_nouvelle_fenetre)))
             End If
 
             activer_boutons_eleve_precedent_suivant()
