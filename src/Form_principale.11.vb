@@ -108,6 +108,9 @@ Partial Public Class Form_principale
                                                     afficher_photos_eleve(eleve)
                                                     Me.Invoke(New delegate_type_rechercher_classe_finie(AddressOf rechercher_classe_commencee), New Object() {eleve.classe, True})
                                                     Me.Invoke(New delegate_type_rechercher_classe_finie(AddressOf rechercher_classe_finie), New Object() {eleve.classe, True})
+                                                    'le défilement ne change pas d'élève tant que le label d'attente est affiché
+                                                    thread_afficher_attente.Abort()
+                                                    Me.Invoke(New delegate_type(AddressOf cacher_label_attente))
                                                     faire_defilement_auto()
                                                     ' This counter is what the demo limit at the top of
                                                     ' the handler is checked against.
