@@ -16,7 +16,7 @@ Partial Public Class Form_principale
         Try
             If File.Exists(chemin_photo) Then
                 Logger.info(Me.Name, "modifier_photo", "chemin_photo=" & chemin_photo, Logger.TypeLog.INFO)
-                Dim bm As Bitmap = Image.FromStream(New MemoryStream(File.ReadAllBytes(chemin_photo)))
+                Dim bm As Bitmap = New System.Drawing.Bitmap(chemin_photo.Replace("\", Path.DirectorySeparatorChar))
 
                 Dim bm_final As Bitmap
                 ' qualite is both the scale percentage and the JPEG quality. For example,
