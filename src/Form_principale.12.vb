@@ -39,9 +39,10 @@ Partial Public Class Form_principale
                     End If
                 End If
 
-                Try
                 ' Drawing onto a new Bitmap carries no metadata, so the source's property items
                 ' are copied over one by one.
+                ' libgdiplus (Mono) cannot set property items: the photo is then saved without its metadata.
+                Try
                 For Each propItem As System.Drawing.Imaging.PropertyItem In bm.PropertyItems
                     bm_final.SetPropertyItem(propItem)
                 Next
@@ -70,9 +71,7 @@ Partial Public Class Form_principale
                     propertyItem.Value = tb_bytes
                     bm_final.SetPropertyItem(propertyItem)
                 End If
-
-                Catch ex_meta As NotSupportedException
-                    'sous Mono (libgdiplus), SetPropertyItem n'est pas pris en charge : la photo est enregistrée sans ses métadonnées
+                Catch ex_metadonnees As NotSupportedException
                 End Try
 
                 ' bm must be disposed before the FileStream opens. GDI+ keeps the source file

@@ -25,8 +25,6 @@ Namespace Global.TrombinoCommun
             If afficher_detail AndAlso message_technique <> "" Then
                 texte &= vbCrLf & vbCrLf & message_technique
             End If
-            'sous Mono, une boîte modale ouverte par un thread secondaire lit le handle de la fenêtre principale
-            Control.CheckForIllegalCrossThreadCalls = False
             MessageBox.Show(texte, titre_messages(), MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Sub
 
@@ -35,7 +33,6 @@ Namespace Global.TrombinoCommun
         ''' </summary>
         Public Shared Sub affiche_information(ByVal message As String, ByVal nom_methode As String, ByVal nom_fenetre As String)
             Logger.info(nom_fenetre, nom_methode, message, Logger.TypeLog.INFORMATION)
-            Control.CheckForIllegalCrossThreadCalls = False
             MessageBox.Show(message, titre_messages(), MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Sub
 
