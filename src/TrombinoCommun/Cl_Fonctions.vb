@@ -25,7 +25,7 @@ Namespace Global.TrombinoCommun
             If afficher_detail AndAlso message_technique <> "" Then
                 texte &= vbCrLf & vbCrLf & message_technique
             End If
-            MessageBox.Show(texte, titre_messages(), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            afficher_message(texte, MessageBoxIcon.Error)
         End Sub
 
         ''' <summary>
@@ -33,7 +33,20 @@ Namespace Global.TrombinoCommun
         ''' </summary>
         Public Shared Sub affiche_information(ByVal message As String, ByVal nom_methode As String, ByVal nom_fenetre As String)
             Logger.info(nom_fenetre, nom_methode, message, Logger.TypeLog.INFORMATION)
-            MessageBox.Show(message, titre_messages(), MessageBoxButtons.OK, MessageBoxIcon.Information)
+            afficher_message(message, MessageBoxIcon.Information)
+        End Sub
+
+        ''' <summary>
+        ''' Affiche le message sur le fil de la dernière fenêtre ouverte quand il vient d'un autre fil (transfert,
+        ''' impression) : sous Mono, une boîte modale ouverte sur un autre fil touche aux autres fenêtres
+        ''' </summary>
+        Private Shared Sub afficher_message(ByVal texte As String, ByVal icone As MessageBoxIcon)
+            Dim fenetre As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible)
+            If fenetre IsNot Nothing AndAlso fenetre.InvokeRequired Then
+                fenetre.Invoke(New Action(Of String, MessageBoxIcon)(AddressOf afficher_message), texte, icone)
+            Else
+                MessageBox.Show(texte, titre_messages(), MessageBoxButtons.OK, icone)
+            End If
         End Sub
 
         Private Shared Function titre_messages() As String
@@ -136,16 +149,32 @@ Namespace Global.TrombinoCommun
             Return CInt(mm * ratio_mm_pixel)
         End Function
 
+        ''' <summary>
+        ''' Taille de police d'une liste : la taille prévue, ajustée du réglage de taille des polices des listes
+        ''' (taille_reference ; 5 est la taille normale), au moins 1
+        ''' </summary>
         Public Shared Function get_taille_police(ByVal taille As Integer, ByVal taille_reference As Integer) As Integer
-            Throw New NotImplementedException("Printing: trombinoscopes, class lists, all pupils, homonyms")
+            Return Math.Max(taille + taille_reference - 5, 1)
         End Function
 
+        ''' <summary>
+        ''' Indique si un élève de la classe ("" : toutes les classes), du numéro et du nom donnés ("" : tous) a sa photo normale
+        ''' </summary>
         Public Shared Function existe_photos_normales(ByVal nom_classe As String, ByVal numero As String, ByVal connexion As OleDbConnection, ByVal nom As String) As Boolean
-            Throw New NotImplementedException("Printing: trombinoscopes, class lists, all pupils, homonyms")
+            Return existe_photos(TypePhoto.NORMALE, nom_classe, numero, connexion, nom)
         End Function
 
+        ''' <summary>
+        ''' Indique si un élève de la classe ("" : toutes les classes), du numéro et du nom donnés ("" : tous) a sa photo réduite
+        ''' </summary>
         Public Shared Function existe_photos_reduites(ByVal nom_classe As String, ByVal numero As String, ByVal connexion As OleDbConnection, ByVal nom As String) As Boolean
-            Throw New NotImplementedException("Printing: trombinoscopes, class lists, all pupils, homonyms")
+            Return existe_photos(TypePhoto.REDUITE, nom_classe, numero, connexion, nom)
+        End Function
+
+        Private Shared Function existe_photos(ByVal type_photo As TypePhoto, ByVal nom_classe As String, ByVal numero As String, ByVal connexion As OleDbConnection, ByVal nom As String) As Boolean
+            Dim eleves As New Cl_Eleves
+            eleves.ChargerElevesClasses(If(nom_classe = "", New List(Of String), New List(Of String) From {nom_classe}), If(connexion, base_eleve), Cl_Eleve.champ.AUCUN, Cl_Eleve.champ.AUCUN, Cl_Eleve.champ.AUCUN)
+            Return eleves.Any(Function(e) (numero = "" OrElse e.numero = numero) AndAlso (nom = "" OrElse e.nom = nom) AndAlso IO.File.Exists(e.get_chemin_photo(type_photo, 1)))
         End Function
 #End Region
 
