@@ -74,6 +74,7 @@ Partial Public Class Form_principale
                                             ' downloads nothing and only redisplays the existing
                                             ' photos.
                                             If eleve.photo_existe(Cl_Commun.nb_photos_par_eleve, TrombinoCommun.Cl_Commun.TypePhoto.grand) Then
+                                                'sous Mono, une boîte modale ouverte par ce fil lit le handle de la fenêtre principale
                                                 Control.CheckForIllegalCrossThreadCalls = False
                                                 reponse = MsgBox(TrombinoCommun.Cl_Commun.langue.get_texte("attentionEleveADejaPhoto"), MsgBoxStyle.YesNo, TrombinoCommun.Cl_Commun.langue.get_texte("photoExistante"))
                                                 If reponse = MsgBoxResult.Yes Then
@@ -220,6 +221,7 @@ Partial Public Class Form_principale
                                         Dim photo_supprimee As Boolean = False
                                         Dim reponse As Integer = MsgBoxResult.Yes
                                         If eleve.photo_existe(Cl_Commun.nb_photos_par_eleve, TrombinoCommun.Cl_Commun.TypePhoto.grand) Then
+                                            'sous Mono, une boîte modale ouverte par ce fil lit le handle de la fenêtre principale
                                             Control.CheckForIllegalCrossThreadCalls = False
                                             reponse = MsgBox(TrombinoCommun.Cl_Commun.langue.get_texte("attentionEleveADejaPhoto"), MsgBoxStyle.YesNo, TrombinoCommun.Cl_Commun.langue.get_texte("photoExistante"))
                                             If reponse = MsgBoxResult.Yes Then
