@@ -74,6 +74,8 @@ Partial Public Class Form_principale
                                             ' downloads nothing and only redisplays the existing
                                             ' photos.
                                             If eleve.photo_existe(Cl_Commun.nb_photos_par_eleve, TrombinoCommun.Cl_Commun.TypePhoto.grand) Then
+                                                'sous Mono, une boîte modale ouverte par ce fil lit le handle de la fenêtre principale
+                                                Control.CheckForIllegalCrossThreadCalls = False
                                                 reponse = MsgBox(TrombinoCommun.Cl_Commun.langue.get_texte("attentionEleveADejaPhoto"), MsgBoxStyle.YesNo, TrombinoCommun.Cl_Commun.langue.get_texte("photoExistante"))
                                                 If reponse = MsgBoxResult.Yes Then
                                                     photo_supprimee = True
@@ -107,6 +109,9 @@ Partial Public Class Form_principale
                                                     afficher_photos_eleve(eleve)
                                                     Me.Invoke(New delegate_type_rechercher_classe_finie(AddressOf rechercher_classe_commencee), New Object() {eleve.classe, True})
                                                     Me.Invoke(New delegate_type_rechercher_classe_finie(AddressOf rechercher_classe_finie), New Object() {eleve.classe, True})
+                                                    'le défilement ne change pas d'élève tant que le label d'attente est affiché
+                                                    thread_afficher_attente.Abort()
+                                                    Me.Invoke(New delegate_type(AddressOf cacher_label_attente))
                                                     faire_defilement_auto()
                                                     ' This counter is what the demo limit at the top of
                                                     ' the handler is checked against.
@@ -216,6 +221,8 @@ Partial Public Class Form_principale
                                         Dim photo_supprimee As Boolean = False
                                         Dim reponse As Integer = MsgBoxResult.Yes
                                         If eleve.photo_existe(Cl_Commun.nb_photos_par_eleve, TrombinoCommun.Cl_Commun.TypePhoto.grand) Then
+                                            'sous Mono, une boîte modale ouverte par ce fil lit le handle de la fenêtre principale
+                                            Control.CheckForIllegalCrossThreadCalls = False
                                             reponse = MsgBox(TrombinoCommun.Cl_Commun.langue.get_texte("attentionEleveADejaPhoto"), MsgBoxStyle.YesNo, TrombinoCommun.Cl_Commun.langue.get_texte("photoExistante"))
                                             If reponse = MsgBoxResult.Yes Then
                                                 photo_supprimee = True
