@@ -81,32 +81,13 @@ Public Class Camera_Tests
     End Function
 
     ''' <summary>
-    ''' Répond à une fenêtre modale par le bouton qui porte ce texte (sans le « & » du raccourci)
-    ''' </summary>
-    Private Shared Function cliquer(ByVal texte As String) As Action(Of Form)
-        Return Sub(fenetre As Form)
-                   Dim choisi As Button = tous_controles(fenetre).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = texte)
-                   If choisi Is Nothing Then fenetre.Close() Else choisi.PerformClick()
-               End Sub
-    End Function
-
-    Private Shared Function tous_controles(ByVal parent As Control) As List(Of Control)
-        Dim liste As New List(Of Control)
-        For Each controle As Control In parent.Controls
-            liste.Add(controle)
-            liste.AddRange(tous_controles(controle))
-        Next
-        Return liste
-    End Function
-
-    ''' <summary>
     ''' Appuie sur le bouton de l'appareil, répond « Automatique » et attend la fin de la détection
     ''' </summary>
     Private Sub connecter()
         Outils.executer_avec_dialogues(Sub()
                                            appuyer("btn_appareil")
                                            attendre(Function() bouton("btn_appareil").BackColor = DraneDor.Cl_Commun.couleur_detection_ok OrElse bouton("btn_appareil").BackColor = DraneDor.Cl_Commun.couleur_detection_erreur)
-                                       End Sub, cliquer(Cl_Commun.langue.get_texte("automatique")))
+                                       End Sub, Outils.cliquer(Cl_Commun.langue.get_texte("automatique")))
     End Sub
 
     ''' <summary>
@@ -175,11 +156,11 @@ Public Class Camera_Tests
             ancienne.Save(flux, Imaging.ImageFormat.Jpeg)
             File.WriteAllBytes(photo, flux.ToArray())
         End Using
-        Dim textes As List(Of String) = evenement(&H4002US, numero, cliquer("No"))
+        Dim textes As List(Of String) = evenement(&H4002US, numero, Outils.cliquer("No"))
         Assert.Contains(Cl_Commun.langue.get_texte("attentionEleveADejaPhoto"), textes(0))
         Assert.Equal(New Size(10, 10), dimensions(photo))
         Assert.False(File.Exists(eleve().get_chemin_photo(Cl_Commun.TypePhoto.grand, 2)))
-        evenement(&H4002US, numero, cliquer("Yes"))
+        evenement(&H4002US, numero, Outils.cliquer("Yes"))
         Assert.Equal(New Size(300, 200), dimensions(photo))
         Assert.False(File.Exists(eleve().get_chemin_photo(Cl_Commun.TypePhoto.grand, 2)))
     End Sub
@@ -219,13 +200,13 @@ Public Class Camera_Tests
         dialogue.SelectedPath = dossier
         Dim fenetre_dossier As Form = Nothing
         Dim annulation As New Timer With {.Interval = 200}
-        AddHandler annulation.Tick, Sub() If fenetre_dossier IsNot Nothing AndAlso fenetre_dossier.Visible Then cliquer("Cancel")(fenetre_dossier)
+        AddHandler annulation.Tick, Sub() If fenetre_dossier IsNot Nothing AndAlso fenetre_dossier.Visible Then Outils.cliquer("Cancel")(fenetre_dossier)
         Try
             Return Outils.executer_avec_dialogues(Sub() appeler("detecter_appareil_complement"),
                                                   Sub(fenetre As Form)
-                                                      If tous_controles(fenetre).OfType(Of TreeView)().Any() AndAlso fenetre_dossier Is Nothing Then
+                                                      If Outils.tous_controles(fenetre).OfType(Of TreeView)().Any() AndAlso fenetre_dossier Is Nothing Then
                                                           fenetre_dossier = fenetre
-                                                          cliquer("OK")(fenetre)
+                                                          Outils.cliquer("OK")(fenetre)
                                                       Else
                                                           annulation.Start()
                                                           fenetre.Close()

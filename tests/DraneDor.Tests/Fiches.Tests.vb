@@ -41,30 +41,6 @@ Public Class Fiches_Tests
         Return Outils.executer_avec_dialogues(Sub() objet.GetType().GetMethod(methode, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(objet, Nothing), repondre)
     End Function
 
-    ''' <summary>
-    ''' Répond à une fenêtre modale en cliquant le bouton (ou le Cl_Bouton) qui porte ce texte
-    ''' </summary>
-    Private Shared Function cliquer(ByVal texte As String) As Action(Of Form)
-        Return Sub(fenetre As Form)
-                   For Each bouton As Button In tous_controles(fenetre).OfType(Of Button)()
-                       If bouton.Text = texte Then
-                           bouton.PerformClick()
-                           Exit Sub
-                       End If
-                   Next
-                   fenetre.Close()
-               End Sub
-    End Function
-
-    Private Shared Function tous_controles(ByVal parent As Control) As List(Of Control)
-        Dim liste As New List(Of Control)
-        For Each controle As Control In parent.Controls
-            liste.Add(controle)
-            liste.AddRange(tous_controles(controle))
-        Next
-        Return liste
-    End Function
-
     Private Shared Function valeur(ByVal requete As String) As String
         Dim lecteur = Cl_Fonctions.ExecuterSQLRetour(Cl_Commun.base_eleve, requete, True)
         lecteur.Read()
@@ -152,7 +128,7 @@ Public Class Fiches_Tests
         Dim saisir As Action(Of Form) = Sub(fenetre As Form)
                                             If fenetre.Controls.OfType(Of TextBox)().Any() Then
                                                 fenetre.Controls.OfType(Of TextBox)().First().Text = nom_classe
-                                                cliquer("OK")(fenetre)
+                                                Outils.cliquer("OK")(fenetre)
                                             Else
                                                 fenetre.Close()
                                             End If
@@ -195,7 +171,7 @@ Public Class Fiches_Tests
                            Dim fenetre As New DraneDor.Form_renommer(ancienne, frm)
                            Outils.executer_avec_dialogues(Sub() fenetre.Show())
                            fenetre.Controls.Find("txt_nom_classe", True)(0).Text = nouvelle
-                           Return appeler(fenetre, "renommer_classe", cliquer(reponse))
+                           Return appeler(fenetre, "renommer_classe", Outils.cliquer(reponse))
                        End Function
         renommer("6A", "6B", "")
         Assert.Equal("2", valeur("SELECT COUNT(*) FROM eleves WHERE classe = '6B';"))
@@ -213,9 +189,9 @@ Public Class Fiches_Tests
         Dim frm As DraneDor.Form_principale = fenetre_principale()
         choisir_classe(frm, "6A")
         Outils.executer_avec_dialogues(Sub() frm.get_objet_lst_eleves().SelectedIndex = 1)
-        appeler(frm, "supprimer_eleve", cliquer("No"))
+        appeler(frm, "supprimer_eleve", Outils.cliquer("No"))
         Assert.Equal("2", valeur("SELECT COUNT(*) FROM eleves WHERE classe = '6A';"))
-        appeler(frm, "supprimer_eleve", cliquer("Yes"))
+        appeler(frm, "supprimer_eleve", Outils.cliquer("Yes"))
         Assert.Equal("0", valeur("SELECT COUNT(*) FROM eleves WHERE nom = 'Durand';"))
         Assert.Equal("Dupont Jean", frm.get_objet_lst_eleves().Text)
     End Sub
@@ -254,9 +230,9 @@ Public Class Fiches_Tests
         Dim numeros As String = "SELECT group_concat(nom || '=' || numero_photo) FROM (SELECT nom, numero_photo FROM eleves ORDER BY num_auto);"
         Assert.Equal("Dupont=2,Durand=3,Bernard=1,Moreau=4", valeur(numeros))
         Call New Cl_Eleve With {.nom = "Abel", .prenom = "Eve", .classe = "6A", .numero = "9"}.Inserer()
-        appeler(frm, "generer_numeros_photo", cliquer(texte("genererNumerosAnnuler")))
+        appeler(frm, "generer_numeros_photo", Outils.cliquer(texte("genererNumerosAnnuler")))
         Assert.Equal("Dupont=2,Durand=3,Bernard=1,Moreau=4,Abel=", valeur(numeros))
-        appeler(frm, "generer_numeros_photo", cliquer(texte("genererNumerosEcraser")))
+        appeler(frm, "generer_numeros_photo", Outils.cliquer(texte("genererNumerosEcraser")))
         Assert.Equal("Dupont=3,Durand=4,Bernard=1,Moreau=5,Abel=2", valeur(numeros))
     End Sub
 

@@ -50,28 +50,12 @@ Public Class Licence_Tests
         Return Outils.executer_avec_dialogues(Sub() GetType(DraneDor.Form_principale).GetMethod(methode, drapeaux).Invoke(objet, parametres), repondre)
     End Function
 
-    Private Shared Function cliquer(ByVal texte As String) As Action(Of Form)
-        Return Sub(fenetre As Form)
-                   Dim choisi As Button = tous_controles(fenetre).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = texte)
-                   If choisi Is Nothing Then fenetre.Close() Else choisi.PerformClick()
-               End Sub
-    End Function
-
-    Private Shared Function tous_controles(ByVal parent As Control) As List(Of Control)
-        Dim liste As New List(Of Control)
-        For Each controle As Control In parent.Controls
-            liste.Add(controle)
-            liste.AddRange(tous_controles(controle))
-        Next
-        Return liste
-    End Function
-
     ''' <summary>
     ''' Export du groupe (L2, L3) : la fenêtre de dossier est validée sur dossier, les autres fermées
     ''' </summary>
     Private Shared Function exporter(ByVal fenetre As DraneDor.Form_principale, ByVal methode As String, ByVal dossier As String) As List(Of String)
         DirectCast(GetType(DraneDor.Form_principale).GetProperty("dlg_repertoire_photos", drapeaux).GetValue(fenetre), FolderBrowserDialog).SelectedPath = dossier
-        Return appeler(fenetre, methode, Sub(f As Form) If tous_controles(f).OfType(Of TreeView)().Any() Then cliquer("OK")(f) Else f.Close())
+        Return appeler(fenetre, methode, Sub(f As Form) If Outils.tous_controles(f).OfType(Of TreeView)().Any() Then Outils.cliquer("OK")(f) Else f.Close())
     End Function
 
     Private Shared Function champ_export(ByVal fenetre As DraneDor.Form_principale) As FieldInfo
@@ -153,7 +137,7 @@ Public Class Licence_Tests
         Assert.Equal("DURAND Alice INE1 Strasbourg", copie.nom & " " & copie.prenom & " " & copie.numero_ine & " " & copie.ville_responsable_legal)
         Assert.NotEqual(eleve.numero, copie.numero)
         Assert.Equal(Color.GreenYellow, fenetre.Controls.Find("btn_frere_soeur", True)(0).BackColor)
-        appeler(fenetre, "creer_frere_soeur", cliquer("Yes"))
+        appeler(fenetre, "creer_frere_soeur", Outils.cliquer("Yes"))
         Assert.Equal(2, fenetre.get_objet_lst_eleves().Items.Count)
         Assert.DoesNotContain(fenetre.get_objet_lst_eleves().Items.Cast(Of Object)(), Function(e) DirectCast(e.row(3), Cl_Eleve).est_frere_soeur)
         fermer(fenetre)

@@ -70,4 +70,23 @@ Public Module Outils
         Return textes
     End Function
 
+    ''' <summary>
+    ''' Réponse à une fenêtre modale : clique le bouton qui porte ce texte, ou ferme la fenêtre
+    ''' </summary>
+    Public Function cliquer(ByVal texte As String) As Action(Of Form)
+        Return Sub(fenetre As Form)
+                   Dim choisi As Button = tous_controles(fenetre).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = texte)
+                   If choisi Is Nothing Then fenetre.Close() Else choisi.PerformClick()
+               End Sub
+    End Function
+
+    Public Function tous_controles(ByVal parent As Control) As List(Of Control)
+        Dim liste As New List(Of Control)
+        For Each controle As Control In parent.Controls
+            liste.Add(controle)
+            liste.AddRange(tous_controles(controle))
+        Next
+        Return liste
+    End Function
+
 End Module
