@@ -260,10 +260,7 @@ Public Class Base_Tests
 
     <Fact>
     Public Sub dialecte_jet_du_remplacement_d_oledb()
-        preparer()
-        Dim chemin As String = Path.Combine(Outils.nouveau_repertoire(), "jet.mdb")
-        DraneDor.Form_importer.creer_base_eleve(chemin, "Collège", "Lyon", "2025-2026", "0671234")
-        Cl_Commun.base_eleve = Cl_Fonctions.ouvrir_connexion_access(chemin)
+        Outils.nouvelle_base("Collège", "Lyon", "2025-2026", "0671234")
         For Each ligne As String In {"Zoé;6A", "élodie;6a", "Eric;5B", "adam;"}
             Dim t As String() = ligne.Split(";"c)
             Call New Cl_Eleve With {.nom = t(0), .classe = t(1), .est_frere_soeur = t(0) = "adam"}.Inserer()
@@ -290,10 +287,7 @@ Public Class Base_Tests
 
     <Fact>
     Public Sub cles_de_tri_et_classes_des_chargements()
-        preparer()
-        Dim chemin As String = Path.Combine(Outils.nouveau_repertoire(), "tri.mdb")
-        DraneDor.Form_importer.creer_base_eleve(chemin, "Collège", "Lyon", "2025-2026", "")
-        Cl_Commun.base_eleve = Cl_Fonctions.ouvrir_connexion_access(chemin)
+        Outils.nouvelle_base("Collège", "Lyon", "2025-2026", "")
         For Each ligne As String In {"Petit;Luc;6A", "Martin;Anne;5B", "Martin;Anne;6A", "Eleve;01;6A", "Eleve;02;6A", "Sans;Classe;"}
             Dim t As String() = ligne.Split(";"c)
             Call New Cl_Eleve With {.nom = t(0), .prenom = t(1), .classe = t(2)}.Inserer()

@@ -16,12 +16,7 @@ Public Class Camera_Tests
     ''' Base neuve ouverte (6A : Dupont, Durand ; Dupont sélectionné), photo tournée de 90°, réduite à 50 % et 25 %
     ''' </summary>
     Public Sub New()
-        Outils.nouvelle_configuration()
-        Dim config As New DraneDor.Cl_Configuration()
-        Dim chemin As String = Path.Combine(Outils.nouveau_repertoire(), "eleves.mdb")
-        DraneDor.Form_importer.creer_base_eleve(chemin, "Collège Test", "Lyon", "2025-2026", "0691234")
-        Cl_Commun.base_eleve = Cl_Fonctions.ouvrir_connexion_access(chemin)
-        Cl_InfosApplication.repertoire_en_cours = Path.GetDirectoryName(chemin)
+        Outils.nouvelle_base("Collège Test", "Lyon", "2025-2026", "0691234")
         Directory.CreateDirectory(Cl_InfosApplication.repertoire_en_cours & Cl_Commun.repertoire_photos)
         For Each nom As String In {"Dupont", "Durand"}
             Call New Cl_Eleve With {.nom = nom, .prenom = "Jean", .classe = "6A", .numero = Cl_Fonctions.generer_numero_eleve()}.Inserer()

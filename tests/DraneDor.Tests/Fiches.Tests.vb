@@ -11,12 +11,7 @@ Public Class Fiches_Tests
     ''' Base neuve ouverte : 6A (Dupont Jean, Durand Marie), 5B (Bernard Luc), Personnels (Moreau Zoé)
     ''' </summary>
     Private Shared Function nouvelle_base() As String
-        Outils.nouvelle_configuration()
-        Dim config As New DraneDor.Cl_Configuration()
-        Dim chemin As String = Path.Combine(Outils.nouveau_repertoire(), "eleves.mdb")
-        DraneDor.Form_importer.creer_base_eleve(chemin, "Collège Test", "Lyon", "2025-2026", "0691234")
-        Cl_Commun.base_eleve = Cl_Fonctions.ouvrir_connexion_access(chemin)
-        Cl_InfosApplication.repertoire_en_cours = Path.GetDirectoryName(chemin)
+        Dim chemin As String = Outils.nouvelle_base("Collège Test", "Lyon", "2025-2026", "0691234")
         For Each ligne As String In {"Dupont;Jean;6A", "Durand;Marie;6A", "Bernard;Luc;5B", "Moreau;Zoé;Personnels"}
             Dim t As String() = ligne.Split(";"c)
             Call New Cl_Eleve With {.nom = t(0), .prenom = t(1), .classe = t(2), .numero = Cl_Fonctions.generer_numero_eleve()}.Inserer()

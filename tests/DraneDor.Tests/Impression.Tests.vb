@@ -16,13 +16,7 @@ Public Class Impression_Tests
     ''' Base neuve ouverte comme le fait le programme, avec son établissement
     ''' </summary>
     Private Sub creer_base()
-        Outils.nouvelle_configuration()
-        Dim config As New DraneDor.Cl_Configuration()
-        Dim repertoire As String = Outils.nouveau_repertoire()
-        Dim chemin As String = Path.Combine(repertoire, "eleves.mdb")
-        DraneDor.Form_importer.creer_base_eleve(chemin, "Collège Test", "Lyon", "2026-2027", "0690000A")
-        Cl_Commun.base_eleve = Cl_Fonctions.ouvrir_connexion_access(chemin)
-        Cl_InfosApplication.repertoire_en_cours = repertoire
+        Dim repertoire As String = Path.GetDirectoryName(Outils.nouvelle_base("Collège Test", "Lyon", "2026-2027", "0690000A"))
         Directory.CreateDirectory(Path.Combine(repertoire, "photos"))
         Cl_Commun.impression_portrait = True
         'la fenêtre principale, créée sur le fil du test : les impressions y reviennent par Invoke

@@ -10,31 +10,11 @@ Public Class Licence_Tests
     Private Const drapeaux As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
 
     ''' <summary>
-    ''' Base neuve (code 0671234 ; 3A : DURAND Alice INE1, MARTIN Bruno ; 4B : BERNARD Hugo), fenêtre principale ouverte
+    ''' Elèves de la base de test : 3A (DURAND Alice INE1, MARTIN Bruno), 4B (BERNARD Hugo)
     ''' </summary>
-    Private Shared Function ouvrir_principale() As DraneDor.Form_principale
-        Outils.nouvelle_configuration()
-        Dim config As New DraneDor.Cl_Configuration()
-        Dim base As String = Path.Combine(Outils.nouveau_repertoire(), "eleves.mdb")
-        DraneDor.Form_importer.creer_base_eleve(base, "Collège", "Ville", "2026-2027", "0671234")
-        Dim connexion = Cl_Fonctions.ouvrir_connexion_access(base)
-        For Each ligne As String In {"3A|1001|DURAND|Alice|INE1", "3A|1002|MARTIN|Bruno|", "4B|2001|BERNARD|Hugo|"}
-            Dim champs As String() = ligne.Split("|"c)
-            Dim eleve As New Cl_Eleve With {.classe = champs(0), .numero = champs(1), .nom = champs(2), .prenom = champs(3), .numero_ine = champs(4), .ville_origine = "Origine", .ville_responsable_legal = "Strasbourg"}
-            eleve.Inserer(connexion)
-        Next
-        connexion.Close()
-        Dim fenetre As New DraneDor.Form_principale()
-        Outils.executer_avec_dialogues(Sub() fenetre.Show())
-        fenetre.ouvrir_base_eleve(base, True)
-        Return fenetre
-    End Function
-
-    Private Shared Function selectionner(ByVal fenetre As DraneDor.Form_principale, ByVal classe As String, ByVal index_eleve As Integer) As Cl_Eleve
-        fenetre.get_objet_lst_classes().Text = classe
-        fenetre.get_objet_lst_eleves().SelectedIndex = index_eleve
-        Application.DoEvents()
-        Return DirectCast(fenetre.get_objet_lst_eleves().SelectedItem.row(3), Cl_Eleve)
+    Private Shared Function eleves_base() As IEnumerable(Of Cl_Eleve)
+        Return From ligne In {"3A|1001|DURAND|Alice|INE1", "3A|1002|MARTIN|Bruno|", "4B|2001|BERNARD|Hugo|"} Let champs = ligne.Split("|"c)
+               Select New Cl_Eleve With {.classe = champs(0), .numero = champs(1), .nom = champs(2), .prenom = champs(3), .numero_ine = champs(4), .ville_origine = "Origine", .ville_responsable_legal = "Strasbourg"}
     End Function
 
     ''' <summary>
@@ -102,12 +82,12 @@ Public Class Licence_Tests
 
     <Fact>
     Public Sub demo_sans_bouton_ni_chemin_de_groupe()
-        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
+        Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
         For Each nom As String In {"btn_frere_soeur", "btn_export_image92_ecole", "btn_export_image92_labo"}
             Assert.False(fenetre.Controls.Find(nom, True)(0).Visible)
         Next
         Assert.Null(champ_export(fenetre).GetValue(fenetre))
-        Dim eleve As Cl_Eleve = selectionner(fenetre, "3A", 0)
+        Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "3A", 0)
         ecrire_photo(eleve, 1)
         Dim nominative As String = eleve.get_chemin_photo_nominative(-1)
         Cl_Fonctions.creer_repertoire(eleve.repertoire_photo_nominative)
@@ -127,8 +107,8 @@ Public Class Licence_Tests
 
     <Fact>
     Public Sub l1_frere_soeur_copie_puis_suppression()
-        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
-        Dim eleve As Cl_Eleve = selectionner(fenetre, "3A", 0)
+        Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
+        Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "3A", 0)
         fenetre.Controls.Find("btn_frere_soeur", True)(0).Visible = True
         appeler(fenetre, "creer_frere_soeur")
         Assert.Equal(3, fenetre.get_objet_lst_eleves().Items.Count)
@@ -145,9 +125,9 @@ Public Class Licence_Tests
 
     <Fact>
     Public Sub l2_export_ecole_alphabetique_par_classe_et_ine()
-        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
-        ecrire_photo(selectionner(fenetre, "3A", 0), 1)
-        ecrire_photo(selectionner(fenetre, "4B", 0), 1)
+        Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
+        ecrire_photo(Outils.selectionner(fenetre, "3A", 0), 1)
+        ecrire_photo(Outils.selectionner(fenetre, "4B", 0), 1)
         Dim dossier As String = Outils.nouveau_repertoire()
         Dim textes As List(Of String) = exporter(fenetre, "exporter_photos_image92_ecole", dossier)
         Assert.Contains("Exportation terminée", String.Join(" ", textes))
@@ -161,8 +141,8 @@ Public Class Licence_Tests
 
     <Fact>
     Public Sub l3_export_labo_et_copie_du_trombino()
-        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
-        Dim eleve As Cl_Eleve = selectionner(fenetre, "3A", 0)
+        Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
+        Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "3A", 0)
         ecrire_photo(eleve, 1)
         ecrire_photo(eleve, 2)
         Dim dossier As String = Outils.nouveau_repertoire()
@@ -176,8 +156,8 @@ Public Class Licence_Tests
 
     <Fact>
     Public Sub l4_l7_nouvelle_photo_exportee_dans_l_export_permanent()
-        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
-        Dim eleve As Cl_Eleve = selectionner(fenetre, "3A", 1)
+        Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
+        Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "3A", 1)
         Dim frm As Form_exporter_photos = export_permanent(fenetre)
         ecrire_photo(eleve, 1)
         exporter_permanent(fenetre, frm)
@@ -191,8 +171,8 @@ Public Class Licence_Tests
 
     <Fact>
     Public Sub l5_absent_exporte_dans_l_export_permanent()
-        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
-        selectionner(fenetre, "4B", 0)
+        Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
+        Outils.selectionner(fenetre, "4B", 0)
         Dim frm As Form_exporter_photos = export_permanent(fenetre)
         appeler(fenetre, "placer_photo_eleve_absent")
         exporter_permanent(fenetre, frm)
@@ -202,8 +182,8 @@ Public Class Licence_Tests
 
     <Fact>
     Public Sub l6_suppression_des_photos_repercutee_dans_l_export()
-        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
-        Dim eleve As Cl_Eleve = selectionner(fenetre, "3A", 0)
+        Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
+        Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "3A", 0)
         Dim frm As Form_exporter_photos = export_permanent(fenetre)
         For i As Integer = 1 To 3
             ecrire_photo(eleve, i)
@@ -224,8 +204,8 @@ Public Class Licence_Tests
 
     <Fact>
     Public Sub l8_modification_deplace_la_photo_nominative()
-        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
-        Dim eleve As Cl_Eleve = selectionner(fenetre, "3A", 1)
+        Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
+        Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "3A", 1)
         Dim ancienne As String = eleve.get_chemin_photo_nominative(-1)
         Cl_Fonctions.creer_repertoire(eleve.repertoire_photo_nominative)
         File.WriteAllBytes(ancienne, {7})

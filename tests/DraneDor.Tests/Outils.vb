@@ -25,6 +25,44 @@ Public Module Outils
     End Function
 
     ''' <summary>
+    ''' Configuration neuve et base neuve de cet établissement, ouverte comme base du programme ; renvoie son chemin
+    ''' </summary>
+    Public Function nouvelle_base(ByVal libelle As String, ByVal ville As String, ByVal annee_scolaire As String, ByVal code As String) As String
+        nouvelle_configuration()
+        Dim config As New DraneDor.Cl_Configuration()
+        Dim chemin As String = Path.Combine(nouveau_repertoire(), "eleves.mdb")
+        DraneDor.Form_importer.creer_base_eleve(chemin, libelle, ville, annee_scolaire, code)
+        Cl_Commun.base_eleve = Cl_Fonctions.ouvrir_connexion_access(chemin)
+        Cl_InfosApplication.repertoire_en_cours = Path.GetDirectoryName(chemin)
+        Return chemin
+    End Function
+
+    ''' <summary>
+    ''' Base neuve (code 0671234) avec ces élèves, fenêtre principale affichée et ouverte sur elle comme le fait le programme
+    ''' </summary>
+    Public Function ouvrir_principale(ByVal eleves As IEnumerable(Of Cl_Eleve)) As DraneDor.Form_principale
+        Dim base As String = nouvelle_base("Collège", "Ville", "2026-2027", "0671234")
+        For Each eleve As Cl_Eleve In eleves
+            eleve.Inserer()
+        Next
+        Cl_Commun.base_eleve.Close()
+        Dim fenetre As New DraneDor.Form_principale()
+        executer_avec_dialogues(Sub() fenetre.Show())
+        fenetre.ouvrir_base_eleve(base, True)
+        Return fenetre
+    End Function
+
+    ''' <summary>
+    ''' Sélectionne la classe puis l'élève (dans l'ordre nom, prénom) dans la fenêtre principale
+    ''' </summary>
+    Public Function selectionner(ByVal fenetre As DraneDor.Form_principale, ByVal classe As String, ByVal index_eleve As Integer) As Cl_Eleve
+        fenetre.get_objet_lst_classes().Text = classe
+        fenetre.get_objet_lst_eleves().SelectedIndex = index_eleve
+        Application.DoEvents()
+        Return DirectCast(fenetre.get_objet_lst_eleves().SelectedItem.row(3), Cl_Eleve)
+    End Function
+
+    ''' <summary>
     ''' Exécute une action du programme en répondant aux fenêtres modales qu'elle ouvre : chaque fenêtre
     ''' est passée à repondre (qui clique le bouton voulu) ou, sans réponse, fermée. Renvoie les textes
     ''' affichés dans ces fenêtres.

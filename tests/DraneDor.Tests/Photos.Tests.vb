@@ -8,34 +8,11 @@ Public Class Photos_Tests
 
 #Region "Préparation"
     ''' <summary>
-    ''' Base neuve (classes 3A : 3 élèves, 4B : 2 élèves), fenêtre principale ouverte sur elle
+    ''' Elèves de la base de test : 3A (3 élèves), 4B (2 élèves)
     ''' </summary>
-    Private Shared Function ouvrir_principale() As DraneDor.Form_principale
-        Outils.nouvelle_configuration()
-        Dim config As New DraneDor.Cl_Configuration()
-        Dim base As String = Path.Combine(Outils.nouveau_repertoire(), "eleves.mdb")
-        DraneDor.Form_importer.creer_base_eleve(base, "Collège", "Ville", "2026-2027", "0671234")
-        Dim connexion = Cl_Fonctions.ouvrir_connexion_access(base)
-        For Each ligne As String In {"3A|1001|DURAND|Alice|INE1", "3A|1002|MARTIN|Bruno|", "3A|1003|PETIT|Chloé|INE3", "4B|2001|BERNARD|Hugo|INE4", "4B|2002|LEROY|Inès|"}
-            Dim champs As String() = ligne.Split("|"c)
-            Dim eleve As New Cl_Eleve With {.classe = champs(0), .numero = champs(1), .nom = champs(2), .prenom = champs(3), .numero_ine = champs(4)}
-            eleve.Inserer(connexion)
-        Next
-        connexion.Close()
-        Dim fenetre As New DraneDor.Form_principale()
-        Outils.executer_avec_dialogues(Sub() fenetre.Show())
-        fenetre.ouvrir_base_eleve(base, True)
-        Return fenetre
-    End Function
-
-    ''' <summary>
-    ''' Sélectionne la classe puis l'élève (dans l'ordre nom, prénom) dans la fenêtre principale
-    ''' </summary>
-    Private Shared Function selectionner(ByVal fenetre As DraneDor.Form_principale, ByVal classe As String, ByVal index_eleve As Integer) As Cl_Eleve
-        fenetre.get_objet_lst_classes().Text = classe
-        fenetre.get_objet_lst_eleves().SelectedIndex = index_eleve
-        Application.DoEvents()
-        Return DirectCast(fenetre.get_objet_lst_eleves().SelectedItem.row(3), Cl_Eleve)
+    Private Shared Function eleves_base() As IEnumerable(Of Cl_Eleve)
+        Return From ligne In {"3A|1001|DURAND|Alice|INE1", "3A|1002|MARTIN|Bruno|", "3A|1003|PETIT|Chloé|INE3", "4B|2001|BERNARD|Hugo|INE4", "4B|2002|LEROY|Inès|"} Let champs = ligne.Split("|"c)
+               Select New Cl_Eleve With {.classe = champs(0), .numero = champs(1), .nom = champs(2), .prenom = champs(3), .numero_ine = champs(4)}
     End Function
 
     ''' <summary>
@@ -101,13 +78,13 @@ Public Class Photos_Tests
 #Region "Travaux"
     <Fact>
     Public Sub j10_photos_affichees_avec_icones_et_j34_suppression_renumerote()
-        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
-        Dim eleve As Cl_Eleve = selectionner(fenetre, "4B", 0)
+        Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
+        Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "4B", 0)
         ecrire_photo(eleve, 1, Color.Red)
         ecrire_photo(eleve, 2, Color.Lime)
         ecrire_photo(eleve, 3, Color.Blue)
-        eleve = selectionner(fenetre, "4B", 1)
-        eleve = selectionner(fenetre, "4B", 0)
+        eleve = Outils.selectionner(fenetre, "4B", 1)
+        eleve = Outils.selectionner(fenetre, "4B", 0)
         Assert.Equal(3, photos_affichees(fenetre))
         Assert.Equal(3, fenetre.Controls.Find("img_meilleure", True).Length)
         cliquer(icone(fenetre, "img_supprimer", 2))
@@ -121,8 +98,8 @@ Public Class Photos_Tests
 
     <Fact>
     Public Sub j33_supprimer_photo_efface_toutes_les_photos()
-        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
-        Dim eleve As Cl_Eleve = selectionner(fenetre, "4B", 0)
+        Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
+        Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "4B", 0)
         ecrire_photo(eleve, 1, Color.Red)
         ecrire_photo(eleve, 2, Color.Blue)
         appeler(fenetre, "supprimer_toutes_photos_eleve", False)
@@ -133,10 +110,10 @@ Public Class Photos_Tests
 
     <Fact>
     Public Sub j35_absent_devient_photo_et_classe_finie()
-        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
-        Dim eleve As Cl_Eleve = selectionner(fenetre, "4B", 1)
-        ecrire_photo(selectionner(fenetre, "4B", 0), 1, Color.Red)
-        eleve = selectionner(fenetre, "4B", 1)
+        Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
+        Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "4B", 1)
+        ecrire_photo(Outils.selectionner(fenetre, "4B", 0), 1, Color.Red)
+        eleve = Outils.selectionner(fenetre, "4B", 1)
         ecrire_photo(eleve, 1, Color.Red)
         ecrire_photo(eleve, 2, Color.Red)
         appeler(fenetre, "placer_photo_eleve_absent")
@@ -148,12 +125,12 @@ Public Class Photos_Tests
 
     <Fact>
     Public Sub j36_meilleure_photo_devient_photo_1_j37_rotation_j38_zoom_j39_histogramme()
-        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
-        Dim eleve As Cl_Eleve = selectionner(fenetre, "4B", 0)
+        Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
+        Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "4B", 0)
         ecrire_photo(eleve, 1, Color.Blue)
         ecrire_photo(eleve, 2, Color.Red, 60, 40)
-        eleve = selectionner(fenetre, "4B", 1)
-        eleve = selectionner(fenetre, "4B", 0)
+        eleve = Outils.selectionner(fenetre, "4B", 1)
+        eleve = Outils.selectionner(fenetre, "4B", 0)
         cliquer(icone(fenetre, "img_meilleure", 2))
         Assert.True(est_rouge(eleve.get_chemin_photo(Cl_Commun.TypePhoto.trombine, 1)))
         Assert.True(est_rouge(eleve.get_chemin_photo(Cl_Commun.TypePhoto.reference, 1)))
@@ -174,8 +151,8 @@ Public Class Photos_Tests
 
     <Fact>
     Public Sub j40_parcourir_place_la_photo_de_classe_avec_loupe()
-        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
-        Dim eleve As Cl_Eleve = selectionner(fenetre, "3A", 0)
+        Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
+        Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "3A", 0)
         Dim source As String = Path.Combine(Outils.nouveau_repertoire(), "classe.jpg")
         File.WriteAllBytes(source, image_jpeg(Color.Red, 80, 50))
         ' La boîte de choix de fichier de Mono n'est pas une fenêtre de l'application : elle est remplie par ses champs
@@ -199,7 +176,7 @@ Public Class Photos_Tests
 
     <Fact>
     Public Sub j41_import_repertoire_avec_absent_et_pas_de_photo()
-        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
+        Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
         Dim repertoire As String = Outils.nouveau_repertoire()
         For Each nom_couleur In {("b.jpg", Color.Lime), ("a.jpg", Color.Red), ("c.jpg", Color.Blue)}
             File.WriteAllBytes(Path.Combine(repertoire, nom_couleur.Item1), image_jpeg(nom_couleur.Item2, 30, 40))
@@ -225,7 +202,7 @@ Public Class Photos_Tests
 
     <Fact>
     Public Sub j41_repertoire_sans_image_donne_le_message()
-        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
+        Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
         Dim import As New DraneDor.Form_importer_asynchrone(fenetre)
         Outils.executer_avec_dialogues(Sub() import.Show())
         import.Controls.Find("txt_repertoire", True)(0).Text = Outils.nouveau_repertoire()
@@ -238,9 +215,9 @@ Public Class Photos_Tests
 
     <Fact>
     Public Sub j43_exporter_les_photos_des_eleves_coches()
-        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
-        ecrire_photo(selectionner(fenetre, "3A", 0), 1, Color.Red)
-        ecrire_photo(selectionner(fenetre, "4B", 0), 1, Color.Blue)
+        Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
+        ecrire_photo(Outils.selectionner(fenetre, "3A", 0), 1, Color.Red)
+        ecrire_photo(Outils.selectionner(fenetre, "4B", 0), 1, Color.Blue)
         Dim destination As String = Outils.nouveau_repertoire()
         Outils.executer_avec_dialogues(Sub() appeler(fenetre, "exporter_photos"), Sub(f)
                                                                                    If TypeOf f Is Form_exporter_photos Then
@@ -263,8 +240,8 @@ Public Class Photos_Tests
 #Region "Règles"
     <Fact>
     Public Sub type_photo_ce_que_la_prise_ecrit_est_ce_que_les_autres_lisent()
-        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
-        Dim eleve As Cl_Eleve = selectionner(fenetre, "3A", 0)
+        Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
+        Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "3A", 0)
         Dim autre As New Cl_Eleve With {.numero = "10011"}
         ecrire_photo(eleve, 10, Color.Red)
         ecrire_photo(eleve, 2, Color.Red)
@@ -285,8 +262,8 @@ Public Class Photos_Tests
 
     <Fact>
     Public Sub changer_de_numero_renomme_les_photos()
-        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
-        Dim eleve As Cl_Eleve = selectionner(fenetre, "3A", 0)
+        Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
+        Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "3A", 0)
         ecrire_photo(eleve, 1, Color.Red)
         ecrire_photo(eleve, 2, Color.Red)
         Dim modifie As New Cl_Eleve With {.numero = "9999"}
@@ -299,14 +276,14 @@ Public Class Photos_Tests
 
     <Fact>
     Public Sub formats_d_export_homonymes_et_photos_suivantes()
-        Dim fenetre As DraneDor.Form_principale = ouvrir_principale()
-        Dim hugo As Cl_Eleve = selectionner(fenetre, "4B", 0)
+        Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
+        Dim hugo As Cl_Eleve = Outils.selectionner(fenetre, "4B", 0)
         hugo.particule = "de" : hugo.est_frere_soeur = True
         Cl_Fonctions.ExecuterSQL(Cl_Commun.base_eleve, "UPDATE eleves SET particule = 'de', est_frere_soeur = 1, nom = 'DURAND', prenom = 'Alice' WHERE numero = '2001';")
         ecrire_photo(hugo, 1, Color.Red)
         ecrire_photo(hugo, 2, Color.Blue)
-        ecrire_photo(selectionner(fenetre, "3A", 0), 1, Color.Red)
-        ecrire_photo(selectionner(fenetre, "3A", 1), 1, Color.Red)
+        ecrire_photo(Outils.selectionner(fenetre, "3A", 0), 1, Color.Red)
+        ecrire_photo(Outils.selectionner(fenetre, "3A", 1), 1, Color.Red)
         Dim export As New Form_exporter_photos(fenetre, Cl_Commun.infos_application)
         export.charger_formulaire()
         export.cocher_tous_les_eleves()
