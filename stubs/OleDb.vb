@@ -47,12 +47,6 @@ Namespace Global.System.Data.OleDb
             sqlite.Close()
         End Sub
 
-        Public ReadOnly Property State As ConnectionState
-            Get
-                Return sqlite.State
-            End Get
-        End Property
-
         Public Sub Dispose() Implements IDisposable.Dispose
             sqlite.Dispose()
         End Sub

@@ -233,30 +233,21 @@ Namespace Global.TrombinoCommun
         ''' Liste (FileInfo) des images d'un répertoire, et de ses sous-répertoires si recursif vaut True
         ''' </summary>
         Public Shared Function get_fichiers_images_dans_repertoire(ByVal repertoire As String, ByVal recursif As Boolean) As ArrayList
-            Dim fichiers As New ArrayList
-            If IO.Directory.Exists(repertoire) Then
-                For Each fichier As IO.FileInfo In New IO.DirectoryInfo(repertoire).GetFiles("*", If(recursif, IO.SearchOption.AllDirectories, IO.SearchOption.TopDirectoryOnly))
-                    If Array.IndexOf(extensions_images, fichier.Extension.ToLower()) >= 0 Then
-                        fichiers.Add(fichier)
-                    End If
-                Next
-            End If
-            Return fichiers
+            Return New ArrayList(lister_images(repertoire, "*", recursif))
         End Function
 
         ''' <summary>
         ''' Liste (chemins complets) des images d'un répertoire dont le nom correspond au filtre
         ''' </summary>
         Public Shared Function get_fichiers_images_dans_repertoire_filtre(ByVal repertoire As String, ByVal filtre As String, ByVal recursif As Boolean) As ArrayList
-            Dim fichiers As New ArrayList
-            If IO.Directory.Exists(repertoire) Then
-                For Each fichier As IO.FileInfo In New IO.DirectoryInfo(repertoire).GetFiles(filtre, If(recursif, IO.SearchOption.AllDirectories, IO.SearchOption.TopDirectoryOnly))
-                    If Array.IndexOf(extensions_images, fichier.Extension.ToLower()) >= 0 Then
-                        fichiers.Add(fichier.FullName)
-                    End If
-                Next
+            Return New ArrayList(lister_images(repertoire, filtre, recursif).Select(Function(fichier) fichier.FullName).ToList())
+        End Function
+
+        Private Shared Function lister_images(ByVal repertoire As String, ByVal filtre As String, ByVal recursif As Boolean) As List(Of IO.FileInfo)
+            If Not IO.Directory.Exists(repertoire) Then
+                Return New List(Of IO.FileInfo)
             End If
-            Return fichiers
+            Return New IO.DirectoryInfo(repertoire).GetFiles(filtre, If(recursif, IO.SearchOption.AllDirectories, IO.SearchOption.TopDirectoryOnly)).Where(Function(fichier) Array.IndexOf(extensions_images, fichier.Extension.ToLower()) >= 0).ToList()
         End Function
 
         ''' <summary>
@@ -303,10 +294,11 @@ Namespace Global.TrombinoCommun
             If Not IO.File.Exists(chemin) Then
                 Return
             End If
+            Dim image_bouton As Image = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(chemin)))
             If TypeOf controle Is PictureBox Then
-                DirectCast(controle, PictureBox).Image = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(chemin)))
+                DirectCast(controle, PictureBox).Image = image_bouton
             Else
-                controle.BackgroundImage = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(chemin)))
+                controle.BackgroundImage = image_bouton
                 controle.BackgroundImageLayout = ImageLayout.Zoom
             End If
         End Sub
