@@ -77,7 +77,7 @@ Public Class Form_importer_asynchrone
             If dlg_repertoire.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 ' InStr returns 0 when the working folder path is not found in the chosen path. A
                 ' chosen path containing it anywhere is refused, not only its subfolders.
-                If InStr(dlg_repertoire.SelectedPath, repertoire_travail) = 0 Then
+                If InStr(dlg_repertoire.SelectedPath.Replace("\", "/"), repertoire_travail.Replace("\", "/")) = 0 Then
                     'Cela signifie que l'utilisateur n'a pas sélectionné un répertoire fils de photos_temp
                     txt_repertoire.Text = dlg_repertoire.SelectedPath
                 Else

@@ -81,13 +81,37 @@ Partial Public Class Form_principale
                 If TrombinoCommun.Cl_Commun.infos_application.est_demo And Cl_Commun.nb_photos_prises >= Cl_Commun.nb_photos_prises_max Then
                     Cl_Fonctions.affiche_information(TrombinoCommun.Cl_Commun.langue.get_texte("versionDeDemoDe") & " " & TrombinoCommun.Cl_Commun.infos_application.titre_application & " " & TrombinoCommun.Cl_Commun.langue.get_texte("nePermetPasPlusDe") & " " & CStr(Cl_Commun.nb_photos_prises_max) & " " & TrombinoCommun.Cl_Commun.langue.get_texte("photos"), "wiaManager_OnEvent", Me.Name)
                 Else
-                    Dim recopier_photo As New delegate_type_recopier_photo(AddressOf recopier_photo_delegate_asynchrone)
-                    recopier_photo.BeginInvoke(Cl_Commun.handle_appareil_photo.GetItem(ItemID), get_eleve_selectionne(), AddressOf recopier_photo_callback, recopier_photo)
-                    Cl_Commun.nb_photos_prises = Cl_Commun.nb_photos_prises + 1
+                    'comme avec MTP : l'élève qui a déjà toutes ses photos ne reçoit la nouvelle que si l'on remplace la dernière
+                    Dim eleve As Cl_Eleve = get_eleve_selectionne()
+                    Dim reponse As Integer = MsgBoxResult.Yes
+                    If eleve.photo_existe(Cl_Commun.nb_photos_par_eleve, TrombinoCommun.Cl_Commun.TypePhoto.grand) Then
+                        reponse = MsgBox(TrombinoCommun.Cl_Commun.langue.get_texte("attentionEleveADejaPhoto"), MsgBoxStyle.YesNo, TrombinoCommun.Cl_Commun.langue.get_texte("photoExistante"))
+                        If reponse = MsgBoxResult.Yes Then supprimer_photo_eleve_thread(Cl_Commun.nb_photos_par_eleve, False)
+                    End If
+                    If reponse = MsgBoxResult.Yes Then
+                        Dim recopier_photo As New delegate_type_recopier_photo(AddressOf recopier_photo_delegate_asynchrone)
+                        recopier_photo.BeginInvoke(Cl_Commun.handle_appareil_photo.GetItem(ItemID), eleve, Sub(resultat) recopier_photo_wia_callback(resultat, eleve), recopier_photo)
+                        Cl_Commun.nb_photos_prises = Cl_Commun.nb_photos_prises + 1
+                    End If
                 End If
             End If
         Catch ex As Exception
             Cl_Fonctions.affiche_erreur(TrombinoCommun.Cl_Commun.langue.get_texte("erreurCapturePhoto"), ex.Message, "wiaManager_OnEvent", Me.Name, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Fin de la copie d'une photo WIA (hors du fil de la fenêtre) : comme avec MTP, les onglets de la classe sont mis à jour
+    ''' puis le défilement automatique passe à l'élève suivant
+    ''' </summary>
+    Private Sub recopier_photo_wia_callback(ByVal result As System.IAsyncResult, ByVal eleve As Cl_Eleve)
+        Try
+            recopier_photo_callback(result)
+            Me.Invoke(New delegate_type_rechercher_classe_finie(AddressOf rechercher_classe_commencee), New Object() {eleve.classe, True})
+            Me.Invoke(New delegate_type_rechercher_classe_finie(AddressOf rechercher_classe_finie), New Object() {eleve.classe, True})
+            faire_defilement_auto()
+        Catch ex As Exception
+            Cl_Fonctions.affiche_erreur(TrombinoCommun.Cl_Commun.langue.get_texte("erreurFinCopiePhoto"), ex.Message, "recopier_photo_wia_callback", Me.Name, True)
         End Try
     End Sub
 

@@ -12,6 +12,7 @@ Public Class HistogramaDesenat
     Public Sub New()
         DoubleBuffered = True
         BackColor = Color.White
+        SetStyle(ControlStyles.Selectable, False)
     End Sub
 
     ''' <summary>

@@ -14,6 +14,9 @@ Namespace Global.TrombinoCommun
         Public Sub New()
             SetStyle(ControlStyles.SupportsTransparentBackColor, True)
             btn_bouton.Dock = DockStyle.Fill
+            'ni le bouton ni son conteneur ne prennent le focus : les touches restent à la fenêtre qui les porte
+            btn_bouton.TabStop = False
+            SetStyle(ControlStyles.Selectable, False)
             Controls.Add(btn_bouton)
         End Sub
 

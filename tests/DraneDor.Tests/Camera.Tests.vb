@@ -246,16 +246,30 @@ Public Class Camera_Tests
     End Sub
 
     <Fact>
-    Public Sub photo_wia_devient_celle_de_l_eleve()
+    Public Sub photo_wia_devient_celle_de_l_eleve_complet_il_garde_ou_remplace_puis_defile()
         Environment.SetEnvironmentVariable("DRANEDOR_APPAREIL", Nothing)
         Environment.SetEnvironmentVariable("DRANEDOR_APPAREIL_WIA", appareil)
         connecter()
         Assert.NotNull(DraneDor.Cl_Commun.handle_appareil_photo)
-        Dim photo_reduite As String = eleve().get_chemin_photo(Cl_Commun.TypePhoto.reduit, 1)
+        Dim dupont As Cl_Eleve = eleve()
+        Dim photo As String = dupont.get_chemin_photo(Cl_Commun.TypePhoto.grand, 1)
+        Dim photo_reduite As String = dupont.get_chemin_photo(Cl_Commun.TypePhoto.reduit, 1)
         declencher(appareil, "IMG_0005.JPG", 400, 600)
         Assert.True(attendre(Function() File.Exists(photo_reduite) AndAlso DraneDor.Cl_Commun.nb_copie_photo_originale_en_cours = 0))
-        Assert.Equal(New Size(300, 200), dimensions(eleve().get_chemin_photo(Cl_Commun.TypePhoto.grand, 1)))
+        Assert.Equal(New Size(300, 200), dimensions(photo))
         Assert.Equal(New Size(150, 100), dimensions(photo_reduite))
+        ' l'élève a sa photo : Non la garde sans rien compter, Oui la remplace puis le défilement passe à l'élève suivant
+        Dim textes As List(Of String) = Outils.executer_avec_dialogues(Sub() appeler("wiaManager_OnEvent", WIA.EventID.wiaEventItemCreated, appareil, "IMG_0005.JPG"), Outils.cliquer("No"))
+        Assert.Contains(Cl_Commun.langue.get_texte("attentionEleveADejaPhoto"), textes.Single())
+        Assert.Equal(1, DraneDor.Cl_Commun.nb_photos_prises)
+        appuyer("btn_mode_auto")
+        Outils.executer_avec_dialogues(Sub()
+                                           declencher(appareil, "IMG_0006.JPG", 40, 60)
+                                           attendre(Function() eleve().nom = "Durand")
+                                       End Sub, Outils.cliquer("Yes"))
+        Assert.Equal("Durand", eleve().nom)
+        Assert.Equal(New Size(30, 20), dimensions(photo))
+        Assert.Equal(1, dupont.get_nb_photos(Cl_Commun.TypePhoto.grand))
     End Sub
 
     <Fact>

@@ -214,6 +214,23 @@ Public Class Photos_Tests
     End Sub
 
     <Fact>
+    Public Sub j41_repertoire_sous_le_repertoire_de_travail_refuse()
+        Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
+        Dim import As New DraneDor.Form_importer_asynchrone(fenetre)
+        Outils.executer_avec_dialogues(Sub() import.Show())
+        ' la fenêtre de dossier (celle qui a un arbre) est validée sur le chemin du champ, le message est fermé
+        Dim choisir = Function(dossier As String) As List(Of String)
+                          Directory.CreateDirectory(dossier)
+                          import.Controls.Find("txt_repertoire", True)(0).Text = dossier
+                          Return Outils.executer_avec_dialogues(Sub() appeler(import, "parcourir_repertoire_photos"), Sub(f As Form) If Outils.tous_controles(f).OfType(Of TreeView)().Any() Then Outils.cliquer("OK")(f) Else f.Close())
+                      End Function
+        Dim refus As Predicate(Of String) = Function(t) t.Contains(Cl_Commun.langue.get_texte("destinationPhotoKO"))
+        Assert.Contains(choisir(Path.Combine(Cl_Commun.repertoire_travail.Replace("\", "/"), "boitier")), refus)
+        Assert.DoesNotContain(choisir(Outils.nouveau_repertoire()), refus)
+        fermer(fenetre)
+    End Sub
+
+    <Fact>
     Public Sub j43_exporter_les_photos_des_eleves_coches()
         Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
         ecrire_photo(Outils.selectionner(fenetre, "3A", 0), 1, Color.Red)
