@@ -79,8 +79,8 @@ Public Class Form_eleves_suivants
     Private Sub redimensionner_police()
         Try
             ' CLng rounds to the nearest integer, for example Height 367 gives 2. A height under
-            ' 85 gives 0, and a zero size makes New Font throw, which the Catch below reports.
-            Dim facteur As Long = CLng(Me.Height / 170)
+            ' 85 would give 0, and a zero size makes New Font throw, so the factor is at least 1.
+            Dim facteur As Long = Math.Max(1, CLng(Me.Height / 170))
             Dim nb_eleves As Integer = get_nb_eleves_a_afficher()
             ' Fewer names get a larger size: 14 points per unit of facteur for 5 names, up to 19
             ' for 1. A count of 0, or any other value, falls back to 14.
@@ -155,6 +155,8 @@ Public Class Form_eleves_suivants
                     Else
                         lbl_se_prepare.Text = TrombinoCommun.Cl_Commun.langue.get_texte("sePreparent") & "..."
                     End If
+                    ' The font size follows the number of names shown.
+                    redimensionner_police()
                 End If
             End If
         Catch ex As Exception

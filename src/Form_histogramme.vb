@@ -200,6 +200,7 @@ Public Class Form_histogramme
         Dim len As Integer = bitData.Stride * picture.Height
         Dim byRGB(len) As Byte
         Runtime.InteropServices.Marshal.Copy(pScan, byRGB, 0, len)
+        picture.UnlockBits(bitData)
 
         Dim stride As Integer = bitData.Stride
         Dim value As Integer

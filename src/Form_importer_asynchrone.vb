@@ -350,8 +350,8 @@ Public Class Form_importer_asynchrone
 
             'Affichage des photos
             For Each eleve As Cl_Eleve In eleves
-                ' If building a tile fails, no tile is added and num_photo is not advanced, so
-                ' that file is offered to the next pupil.
+                ' If building a tile fails, the pupil gets a tile without photo and that file is
+                ' passed over, so tile index and pupil index stay equal.
                 Try
                     'Déclaration de la photo
                     Dim photo As Cl_Photo
@@ -382,6 +382,12 @@ Public Class Form_importer_asynchrone
 
                 Catch ex As Exception
                     affiche_erreur("Erreur sur la photo " & fichier_photo.Name & " et sur l'élève " & eleve.nom & Space(1) & eleve.prenom, ex.Message, "generer_visuels_photo_eleve", Me.Name, False)
+                    Dim photo_vide As New Cl_Photo(num_photo + 1, String.Empty, eleve.prenom & Space(1) & eleve.nom, langue.get_texte("menuClicPasPhotoImportPhotos"), False, pnl_photos.Width, dim_photo, Cl_Commun.rotation_photo)
+                    AddHandler photo_vide.evt_click_droit_absent, AddressOf assigner_image_eleve_absent
+                    AddHandler photo_vide.evt_click_droit_ignorer, AddressOf decaler_images_eleves
+                    AddHandler photo_vide.evt_click_droit_pas_de_photo, AddressOf enlever_photo_eleve
+                    pnl_photos.Controls.Add(photo_vide)
+                    num_photo = num_photo + 1
                 End Try
             Next
 
@@ -467,6 +473,7 @@ Public Class Form_importer_asynchrone
                     ' The "ignore" action shifts files left. The loop runs forward so each tile
                     ' reads its right neighbour before that neighbour changes. The last tile keeps
                     ' its own file, so it now repeats the file of the tile before it.
+                    Dim chemin_fichier_ignore As String = photo_cliquee.chemin_fichier
                     For numero_photo_deplacement As Integer = index To pnl_photos.Controls.Count - 2
                         photo_courante = pnl_photos.Controls(numero_photo_deplacement)
                         photo_precedente = pnl_photos.Controls(numero_photo_deplacement + 1)
@@ -500,11 +507,15 @@ Public Class Form_importer_asynchrone
                         End If
                     Next
 
-                    'Si la photo n'est pas présente (sans doute à cause d'un double décalage), on traite la première photo du repertoire des photos
+                    'Si la photo n'est pas présente (élève absent ou sans photo), on traite le fichier qui suit le dernier fichier utilisé
                     If Not trouve_fichier Then
-                        ' With -1, the increment below gives index 0, so the first file of the
-                        ' folder is used.
+                        ' The last file shown by a tile or just ignored is found. With -1, the
+                        ' increment below gives index 0, so the first file of the folder is used.
                         numero_fichier = -1
+                        For numero As Integer = 0 To fichiers_image.Count - 1
+                            Dim chemin_fichier As String = CType(fichiers_image(numero), IO.FileInfo).FullName
+                            If chemin_fichier = chemin_fichier_ignore OrElse pnl_photos.Controls.Cast(Of Cl_Photo)().Any(Function(photo) photo.chemin_fichier = chemin_fichier) Then numero_fichier = numero
+                        Next
                         trouve_fichier = True
                     End If
 

@@ -294,8 +294,8 @@ Public Class Form_modifier
             data_table.Columns.Add(data_column)
             ' The UNION adds a single empty-string row when any pupil has no class. UNION also
             ' removes duplicates.
-            sql = "SELECT DISTINCT classe FROM eleves WHERE classe IS NOT NULL ORDER BY classe " & _
-                  "UNION SELECT DISTINCT """" FROM eleves WHERE classe IS NULL;"
+            sql = "SELECT DISTINCT classe FROM eleves WHERE classe IS NOT NULL " & _
+                  "UNION SELECT DISTINCT """" FROM eleves WHERE classe IS NULL ORDER BY classe;"
 
             data_reader = TrombinoCommun.Cl_Fonctions.ExecuterSQLRetour(TrombinoCommun.Cl_Commun.base_eleve, sql, False)
 

@@ -178,12 +178,15 @@ Partial Public Class Form_principale
             If File.Exists(img_chemin) Then
                 Dim form_zoom As New Form_zoom(img_chemin, 0, 0, Screen.FromControl(Me).Bounds.Width, Screen.FromControl(Me).Bounds.Height)
                 form_zoom.ShowDialog()
+                form_zoom.Dispose()
             Else
                 ' With no file on disk, the displayed image is cloned so the zoom window gets its
                 ' own copy. This branch sizes to the primary screen rather than the form's screen.
                 Dim img_zoom As Image = img.Image.Clone
                 Dim form_zoom As New Form_zoom(img_zoom, 0, 0, Screen.PrimaryScreen.Bounds.Width, Screen.PrimaryScreen.Bounds.Height)
                 form_zoom.ShowDialog()
+                form_zoom.Dispose()
+                img_zoom.Dispose()
             End If
         Catch ex As Exception
             affiche_erreur("", ex.Message, "afficher_zoom_photo_eleve", Name, True)
@@ -315,7 +318,7 @@ Partial Public Class Form_principale
 
             bmp_img_source = New Bitmap(w, h)
             grp_img = Graphics.FromImage(bmp_img_source)
-            grp_img.DrawImage(bmp_img, 0, 0, w - 1, h - 1)
+            grp_img.DrawImage(bmp_img, 0, 0, w, h)
 
             If est_gauche Then
                 ' Rotate270 is a quarter turn counterclockwise, which is left. Rotate90 is
@@ -538,8 +541,8 @@ Partial Public Class Form_principale
                 img.Height = result_height
 
                 'positionnement
-                totalw = (pnl_modele_largeur.Width - (nb_colonnes_totales * img.Width) - ((nb_colonnes_totales - 1) * Cl_Commun.espace_entre_photos_eleve)) / 2
-                totalh = (pnl_modele_largeur.Height - (nb_colonnes * img.Height) - ((nb_colonnes - 1) * Cl_Commun.espace_entre_photos_eleve)) / 2
+                totalw = (pnl_modele_largeur.Width - (nb_colonnes_totales * img.Width) - ((nb_colonnes_totales - 1) * Cl_Commun.espace_entre_photos_eleve / 2)) / 2
+                totalh = (pnl_modele_largeur.Height - (nb_colonnes * img.Height) - ((nb_colonnes - 1) * Cl_Commun.espace_entre_photos_eleve / 2)) / 2
                 img.Top = totalh + ((ligne_entree - 1) * (img.Height + Cl_Commun.espace_entre_photos_eleve / 2))
                 img.Left = totalw + ((colonne_entree - 1) * (img.Width + Cl_Commun.espace_entre_photos_eleve / 2))
 

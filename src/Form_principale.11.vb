@@ -253,19 +253,19 @@ Partial Public Class Form_principale
                                                 fichier_photo.Refresh()
                                                 nb_essais = nb_essais - 1
                                             End While
-                                            File.Copy(fichier_photo.FullName, chemin_photo_destination)
+                                            File.Copy(fichier_photo.FullName, chemin_photo_destination, True)
                                             modifier_photo(chemin_photo_destination, Cl_Commun.rotation_photo, Cl_Commun.qualite_photo, fichier_photo.Name)
                                             ' With a standard-group licence, the permanent export
                                             ' runs after the full image is saved and before the
-                                            ' reduced one. It uses the student and class currently
-                                            ' selected in the lists.
+                                            ' reduced one. It uses the student and class of this
+                                            ' photo.
                                             If Cl_Specifique.licence_appartient_groupe(Cl_Specifique.groupes.standard) Then
                                                 Control.CheckForIllegalCrossThreadCalls = False
-                                                frm_export_permanent.exporter_photos_format(Cl_Commun.format_export_permanent, Cl_InfosApplication.repertoire_en_cours & Cl_InfosApplication.repertoire_photos_export_permanent, True, lst_eleves.SelectedValue.ToString(), lst_classes.SelectedValue.ToString(), Cl_Commun.creer_sous_repertoire_export_permanent, True)
+                                                frm_export_permanent.exporter_photos_format(Cl_Commun.format_export_permanent, Cl_InfosApplication.repertoire_en_cours & Cl_InfosApplication.repertoire_photos_export_permanent, True, eleve.num_auto.ToString(), eleve.classe, Cl_Commun.creer_sous_repertoire_export_permanent, True)
                                                 Control.CheckForIllegalCrossThreadCalls = True
                                             End If
                                             chemin_photo_reduit = eleve.get_chemin_photo(TrombinoCommun.Cl_Commun.TypePhoto.reduit, numero_photo)
-                                            File.Copy(fichier_photo.FullName, chemin_photo_reduit)
+                                            File.Copy(fichier_photo.FullName, chemin_photo_reduit, True)
                                             ' Here the reduced copy comes from the unrotated
                                             ' camera file, so unlike the camera-event path it is
                                             ' rotated again with rotation_photo.
@@ -274,11 +274,12 @@ Partial Public Class Form_principale
                                             ' progress.
                                             If Not Cl_Commun.suppression_photo_en_cours Then afficher_photos_eleve(eleve)
                                             ' Deleting the source is best-effort. Once it is gone,
-                                            ' the next poll sees fewer files and only resets the
-                                            ' baseline.
+                                            ' it leaves the baseline too, so a photo arriving
+                                            ' before the next poll is still new.
                                             If Cl_Commun.supprimer_photos_complement Then
                                                 Try
                                                     File.Delete(fichier_photo.FullName)
+                                                    photos_actuelles.RemoveAt(i)
                                                 Catch ex_suppression As Exception
                                                 End Try
                                             End If
@@ -338,6 +339,7 @@ Partial Public Class Form_principale
             End While
         Catch ex_abort As ThreadAbortException
         Catch ex As Exception
+            Control.CheckForIllegalCrossThreadCalls = True
             Try
                 thread_afficher_attente.Abort()
                 Me.Invoke(New delegate_type(AddressOf cacher_label_attente))
@@ -395,14 +397,14 @@ Partial Public Class Form_principale
     Private Sub recopier_photo_delegate_asynchrone(ByVal objetWIA As WIA.Item, eleve As Cl_Eleve)
         Try
             Logger.info(Me.Name, "recopier_photo_delegate_asynchrone", "Cl_Commun.nb_copie_photo_originale_en_cours = " & CStr(Cl_Commun.nb_copie_photo_originale_en_cours) & "+1", Logger.TypeLog.normal)
-            Cl_Commun.nb_copie_photo_originale_en_cours = Cl_Commun.nb_copie_photo_originale_en_cours + 1
+            Interlocked.Increment(Cl_Commun.nb_copie_photo_originale_en_cours)
             Logger.info(Me.Name, "recopier_photo_delegate_asynchrone", "recopier_une_photo_en_grand(numero_eleve) = (" & eleve.numero & ")", Logger.TypeLog.normal)
             recopier_une_photo_en_grand(objetWIA, eleve)
             Logger.info(Me.Name, "recopier_photo_delegate_asynchrone", "Cl_Commun.nb_copie_photo_originale_en_cours = " & CStr(Cl_Commun.nb_copie_photo_originale_en_cours) & "-1", Logger.TypeLog.normal)
             ' recopier_une_photo_en_grand catches its own exceptions, so this decrement also runs
             ' after a failed copy. That keeps the wait loop in callback_appareil_photo_wpd from
             ' blocking forever.
-            Cl_Commun.nb_copie_photo_originale_en_cours = Cl_Commun.nb_copie_photo_originale_en_cours - 1
+            Interlocked.Decrement(Cl_Commun.nb_copie_photo_originale_en_cours)
         Catch ex As Exception
             Cl_Fonctions.affiche_erreur(TrombinoCommun.Cl_Commun.langue.get_texte("erreurCopieAsynchrone"), ex.Message, "recopier_photo_delegate_asynchrone", Me.Name, True)
         End Try
@@ -441,7 +443,7 @@ Partial Public Class Form_principale
             Control.CheckForIllegalCrossThreadCalls = True
             If Cl_Specifique.licence_appartient_groupe(Cl_Specifique.groupes.standard) Then
                 Control.CheckForIllegalCrossThreadCalls = False
-                frm_export_permanent.exporter_photos_format(Cl_Commun.format_export_permanent, Cl_InfosApplication.repertoire_en_cours & Cl_InfosApplication.repertoire_photos_export_permanent, True, lst_eleves.SelectedValue.ToString(), lst_classes.SelectedValue.ToString(), Cl_Commun.creer_sous_repertoire_export_permanent, True)
+                frm_export_permanent.exporter_photos_format(Cl_Commun.format_export_permanent, Cl_InfosApplication.repertoire_en_cours & Cl_InfosApplication.repertoire_photos_export_permanent, True, eleve.num_auto.ToString(), eleve.classe, Cl_Commun.creer_sous_repertoire_export_permanent, True)
                 Control.CheckForIllegalCrossThreadCalls = True
             End If
             Logger.info(Me.Name, "recopier_une_photo_en_grand", "recherche mini a supprimer", Logger.TypeLog.normal)
@@ -449,7 +451,8 @@ Partial Public Class Form_principale
             Logger.info(Me.Name, "recopier_une_photo_en_grand", "mini a supprimer : " & chemin_photo_mini, Logger.TypeLog.normal)
             ' The mini file for this number is queued, and the whole queue is retried on every
             ' call. Entries leave the queue only once their file existed and was deleted. Files
-            ' that do not exist yet stay queued.
+            ' that do not exist yet stay queued. Copies running side by side share the queue.
+            SyncLock Cl_Commun.fichiers_mini_a_supprimer
             Cl_Commun.fichiers_mini_a_supprimer.Add(chemin_photo_mini)
             Logger.info(Me.Name, "recopier_une_photo_en_grand", "Cl_Commun.fichiers_mini_a_supprimer.Count=" & CStr(Cl_Commun.fichiers_mini_a_supprimer.Count), Logger.TypeLog.normal)
             ' The loop goes backwards so that RemoveAt does not shift entries not yet visited.
@@ -463,7 +466,9 @@ Partial Public Class Form_principale
                 Catch ex_mini As Exception
                 End Try
             Next
+            End SyncLock
         Catch ex As Exception
+            Control.CheckForIllegalCrossThreadCalls = True
             Cl_Fonctions.affiche_erreur(TrombinoCommun.Cl_Commun.langue.get_texte("erreurCopieDeleguee"), ex.Message, "recopier_une_photo_en_grand", Me.Name, True)
         End Try
         Logger.info(Me.Name, "recopier_une_photo_en_grand", "fin", Logger.TypeLog.normal)

@@ -26,7 +26,7 @@ Partial Public Class Form_principale
                 Dim larg_bm As Integer = (bm.Width * qualite) / 100
                 bm_final = New Bitmap(larg_bm, haut_bm)
                 Dim graphicsHandle As Graphics = Graphics.FromImage(bm_final)
-                graphicsHandle.DrawImage(bm, 0, 0, larg_bm - 1, haut_bm - 1)
+                graphicsHandle.DrawImage(bm, 0, 0, larg_bm, haut_bm)
 
 
                 ' An angle of 90 turns the image counter-clockwise. Any other non-zero angle, 180
@@ -55,12 +55,11 @@ Partial Public Class Form_principale
                     bm_final.RemovePropertyItem(orientationPropertyId)
                 End If
 
-                If Not String.IsNullOrEmpty(metaCommentaire) Then
+                If Not String.IsNullOrEmpty(metaCommentaire) AndAlso bm.PropertyIdList.Length > 0 Then
                     Dim propertyItem As System.Drawing.Imaging.PropertyItem
                     ' PropertyItem has no public constructor, so an existing item is reused as a
-                    ' template. A source with no properties makes this throw, and the Catch
-                    ' reports it. bm must still be alive here, so this block stays before
-                    ' bm.Dispose.
+                    ' template. A source with no properties has none, and gets no comment. bm
+                    ' must still be alive here, so this block stays before bm.Dispose.
                     propertyItem = bm.GetPropertyItem(bm.PropertyIdList(0))
                     propertyItem.Type = 2 ' corresponds to an ASCII string
                     propertyItem.Id = 37510 ' Correspond à la propriété "UserComment"
@@ -199,7 +198,7 @@ Partial Public Class Form_principale
     Private Sub supprimer_photo_eleve_thread(ByVal index_photo_a_supprimer As Integer, Optional ByVal decaler_photos As Boolean = True)
         Try
             If frm_histogramme.Visible = True Then
-                frm_histogramme.Hide()
+                Me.Invoke(New delegate_type(AddressOf frm_histogramme.Hide))
             End If
 
             Me.Invoke(New delegate_type_supprimer_photo(AddressOf Me.supprimer_photo_eleve_delegate), New Object() {index_photo_a_supprimer, decaler_photos})
@@ -267,6 +266,8 @@ Partial Public Class Form_principale
             selectionner_liste_eleves()
             Cl_Commun.suppression_photo_en_cours = False
         Catch ex As Exception
+            Cl_Commun.suppression_photo_en_cours = False
+            System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = True
             Cl_Fonctions.affiche_erreur(TrombinoCommun.Cl_Commun.langue.get_texte("erreurSuppressionPhoto"), ex.Message, "supprimer_toutes_photos_eleve_delegate", Me.Name, True)
         End Try
     End Sub
@@ -321,6 +322,8 @@ Partial Public Class Form_principale
             rechercher_classe_finie(eleve_en_cours.classe, True)
             Cl_Commun.suppression_photo_en_cours = False
         Catch ex As Exception
+            Cl_Commun.suppression_photo_en_cours = False
+            System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = True
             Cl_Fonctions.affiche_erreur("", ex.Message, "supprimer_photo_eleve_delegate", Me.Name, True)
         End Try
 

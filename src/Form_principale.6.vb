@@ -105,7 +105,7 @@ Partial Public Class Form_principale
                     compteur += 1
                     req = "UPDATE eleves SET numero_photo = " & compteur & " WHERE num_auto = " & mon_eleve.num_auto & ";"
 
-                    Cl_Fonctions.ExecuterSQLRetour(Cl_Commun.base_eleve, req)
+                    Cl_Fonctions.ExecuterSQL(Cl_Commun.base_eleve, req)
                 Next
 
 
@@ -267,6 +267,7 @@ Partial Public Class Form_principale
 
                 If dr.Read Then
                     nb_classes = Integer.Parse(dr.Item("nb_classes").ToString())
+                    dr.Close()
                     If nb_classes = 0 Then
                         ' To make the new class exist, a placeholder pupil is inserted with the
                         ' generic pupil label as name and "01" as first name.

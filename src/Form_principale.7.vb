@@ -149,6 +149,7 @@ Partial Public Class Form_principale
                 End If
             End If
         Catch ex As Exception
+            Control.CheckForIllegalCrossThreadCalls = True
             Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("erreurPlacementPhotoEleveAbsent"), ex.Message, "placer_photo_eleve_absent", Me.Name, True)
         End Try
     End Sub
@@ -259,6 +260,8 @@ Partial Public Class Form_principale
                 End If
             End If
         Catch ex As Exception
+            ' The panel shown above is hidden again, so a later print is not refused.
+            pnl_ouverture_liste.Visible = False
             Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("erreurPreparationAffichageCalrovioscope"), ex.Message, "imprimer_calrovioscope_classe", Me.Name, True)
         End Try
     End Sub
@@ -596,7 +599,7 @@ Partial Public Class Form_principale
                 End If
 
                 ' Cross-thread checks stay off across all three exports and are switched back on
-                ' only here.
+                ' here, or in the Catch when an export fails.
                 Control.CheckForIllegalCrossThreadCalls = True
 
                 ' The message appears only after a folder was chosen. Cancelling the folder dialog
@@ -604,6 +607,7 @@ Partial Public Class Form_principale
                 Cl_Fonctions.affiche_information("Exportation terminée", "exporter_photos_obnonex_ecole", Me.Name)
             End If
         Catch ex As Exception
+            Control.CheckForIllegalCrossThreadCalls = True
             Cl_Fonctions.affiche_erreur("Erreur d'exportation des photos pour l'établissement scolaire", ex.Message, "exporter_photos_obnonex_ecole", Me.Name, True)
         End Try
     End Sub

@@ -58,7 +58,7 @@ Partial Public Class Form_principale
 
 
                 ' This is a shared Control setting, so it turns the cross-thread check off for
-                ' every control in the process until it is set back below.
+                ' every control in the process until it is set back below, or in the Catch.
                 CheckForIllegalCrossThreadCalls = False
                 Try
                     Dim reader As OleDbDataReader
@@ -120,6 +120,7 @@ Partial Public Class Form_principale
             End If
 
         Catch ex As Exception
+            Windows.Forms.Control.CheckForIllegalCrossThreadCalls = True
             TrombinoCommun.Cl_Fonctions.affiche_erreur("Erreur d'exportation des photos pour le labo", ex.Message, "exporter_photos_image92_labo", Me.Name, True)
         End Try
     End Sub

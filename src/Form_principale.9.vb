@@ -474,7 +474,7 @@ Partial Public Class Form_principale
             Me.Invoke(New delegate_type_eleve(AddressOf redimensionner_positionner_photos_eleve), eleve)
             Me.Invoke(New delegate_type(AddressOf afficher_histogramme_changement_photo_eleve))
         Catch ex As Exception
-
+            Logger.info(Me.Name, "afficher_photos_eleve", "ERREUR " & ex.Message, Logger.TypeLog.INFORMATION)
         End Try
     End Sub
     ''' <summary>

@@ -130,7 +130,7 @@ Public Class Form_renommer
                 ' An empty name or one made only of spaces is refused before any query runs.
                 Call Cl_Fonctions.affiche_information(Cl_Commun.langue.get_texte("saisirClasseDifferente"), "renommer_classe", Me.Name)
                 'Si le nom de classe est différent de l'ancienne classe
-            ElseIf Me.txt_nom_classe.Text = Me.classe_modifiee Then
+            ElseIf Me.txt_nom_classe.Text.Trim = Me.classe_modifiee Then
 
                 ' A rename to the current name would change nothing, so it gets the same message
                 ' as an empty entry.

@@ -87,9 +87,9 @@ Public Class Form_transferer
             Dim nombre_classes As Integer = 0
             Dim nombre_eleves As Integer = 0
             Dim nombre_photos_normales As Integer = 0
-            Dim taille_photos_normales As Integer = 0
+            Dim taille_photos_normales As Long = 0
             Dim nombre_photos_reduites As Integer = 0
-            Dim taille_photos_reduites As Integer = 0
+            Dim taille_photos_reduites As Long = 0
             Dim di As System.IO.DirectoryInfo
             Dim tab_fichiers As System.IO.FileInfo()
             Dim fi As System.IO.FileInfo
@@ -149,8 +149,8 @@ Public Class Form_transferer
 #Region "Méthodes privées"
     ''' <summary>
     ''' Runs on the worker thread started by transferer. Every exit ends by calling back through
-    ''' Invoke: it closes the form on success, or hides the wait panel on an empty path, an existing
-    ''' folder or an error.
+    ''' Invoke, unless the window was closed meanwhile: it closes the form on success, or hides the
+    ''' wait panel on an empty path, an existing folder or an error.
     ''' </summary>
     Private Sub transferer_thread()
         Try
@@ -173,8 +173,8 @@ Public Class Form_transferer
                 dr = Cl_Fonctions.ExecuterSQLRetour(Cl_Commun.base_eleve, sql, False)
 
                 If dr.Read Then
-                    ' A NULL label gives an empty name rather than an exception.
-                    nomEtablissement = IIf(dr.Item("libelle").Equals(DBNull.Value), "", dr.Item("libelle").ToString)
+                    ' A NULL label keeps the default name rather than an exception.
+                    nomEtablissement = IIf(dr.Item("libelle").Equals(DBNull.Value), nomEtablissement, dr.Item("libelle").ToString)
                 End If
 
                 dr.Close()
@@ -259,18 +259,19 @@ Public Class Form_transferer
 
                     Cl_Fonctions.affiche_information(str_transfert_termine & vbNewLine & str_vous_pouvez_importer & " '" & repertoire_sortie & "' " & str_dans_trombino_scolaire, "transferer", Me.Name)
                     ' Invoke runs the close on the thread that owns the form. Exit Sub skips
-                    ' hiding the panel, since the form is going away.
-                    Me.Invoke(New delegate_type(AddressOf fermer_formulaire))
+                    ' hiding the panel, since the form is going away. A window already closed
+                    ' has no handle left to invoke on.
+                    If IsHandleCreated Then Me.Invoke(New delegate_type(AddressOf fermer_formulaire))
                     Exit Sub
                 End If
             End If
 
-            Me.Invoke(New delegate_type(AddressOf cacher_message_attente))
+            If IsHandleCreated Then Me.Invoke(New delegate_type(AddressOf cacher_message_attente))
         Catch ex As Exception
             Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("erreurTransfertDonnees"), ex.Message, "transferer", Me.Name, True)
             ' A failure partway leaves a partly filled output folder behind, so a retry stops at
             ' the existing-folder check until that folder is removed.
-            Me.Invoke(New delegate_type(AddressOf cacher_message_attente))
+            If IsHandleCreated Then Me.Invoke(New delegate_type(AddressOf cacher_message_attente))
         End Try
     End Sub
 

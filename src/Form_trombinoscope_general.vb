@@ -124,7 +124,7 @@ Public Partial Class Form_trombinoscope_general
       'verification de la saisie du formulaire
       Dim entier As Integer
       ' IsNumeric accepts decimals, but the Integer.TryParse after it does not, so only whole
-      ' numbers get through. The ElseIf chain stops at the first bad field, so one error is shown
+      ' numbers above 0 get through. The ElseIf chain stops at the first bad field, so one error is shown
       ' at a time.
       If rbt_dimensions_globales.Checked Then
         If String.IsNullOrEmpty(txt_hauteur_globale.Text) Then
@@ -133,7 +133,7 @@ Public Partial Class Form_trombinoscope_general
         ElseIf Not IsNumeric(txt_hauteur_globale.Text) Then
           Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("saisieHauteurInvalide"), String.Empty, "generer_trombinoscope", Name, False)
           validation = False
-        ElseIf Not Integer.TryParse(txt_hauteur_globale.Text, entier) Then
+        ElseIf Not Integer.TryParse(txt_hauteur_globale.Text, entier) OrElse entier <= 0 Then
           Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("saisieHauteurInvalide"), String.Empty, "generer_trombinoscope", Name, False)
           validation = False
         ElseIf String.IsNullOrEmpty(txt_largeur_globale.Text) Then
@@ -142,7 +142,7 @@ Public Partial Class Form_trombinoscope_general
         ElseIf Not IsNumeric(txt_largeur_globale.Text) Then
           Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("saisieLargeurInvalide"), String.Empty, "generer_trombinoscope", Name, False)
           validation = False
-        ElseIf Not Integer.TryParse(txt_largeur_globale.Text, entier) Then
+        ElseIf Not Integer.TryParse(txt_largeur_globale.Text, entier) OrElse entier <= 0 Then
           Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("saisieLargeurInvalide"), String.Empty, "generer_trombinoscope", Name, False)
           validation = False
         End If
@@ -153,7 +153,7 @@ Public Partial Class Form_trombinoscope_general
         ElseIf Not IsNumeric(txt_hauteur_photo.Text) Then
           Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("saisieHauteurInvalide"), String.Empty, "generer_trombinoscope", Name, False)
           validation = False
-        ElseIf Not Integer.TryParse(txt_hauteur_photo.Text, entier) Then
+        ElseIf Not Integer.TryParse(txt_hauteur_photo.Text, entier) OrElse entier <= 0 Then
           Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("saisieHauteurInvalide"), String.Empty, "generer_trombinoscope", Name, False)
           validation = False
         ElseIf String.IsNullOrEmpty(txt_largeur_photo.Text) Then
@@ -162,7 +162,7 @@ Public Partial Class Form_trombinoscope_general
         ElseIf Not IsNumeric(txt_largeur_photo.Text) Then
           Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("saisieLargeurInvalide"), String.Empty, "generer_trombinoscope", Name, False)
           validation = False
-        ElseIf Not Integer.TryParse(txt_largeur_photo.Text, entier) Then
+        ElseIf Not Integer.TryParse(txt_largeur_photo.Text, entier) OrElse entier <= 0 Then
           Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("saisieLargeurInvalide"), String.Empty, "generer_trombinoscope", Name, False)
           validation = False
         ElseIf String.IsNullOrEmpty(txt_nb_photos_par_ligne.Text) Then
@@ -238,7 +238,7 @@ Public Partial Class Form_trombinoscope_general
         appel_delegue_imprime.BeginInvoke(True, noms_classes, est_qualite_normale, largeur_page, hauteur_page, nombre_par_ligne, nombre_lignes, Nothing, Nothing)
       End If
     Catch ex As Exception
-
+      Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("erreurGenerationTrombiGenerique"), ex.Message, "generer_trombinoscope", Name, True)
     End Try
   End Sub
 

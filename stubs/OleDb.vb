@@ -173,11 +173,6 @@ Namespace Global.System.Data.OleDb
             End If
             'fonction CStr de VBA
             requete = Regex.Replace(requete, "\bCStr\s*\(([^()]*)\)", "CAST($1 AS TEXT)", options)
-            'ORDER BY placé avant UNION : SQLite ne l'accepte qu'à la fin
-            Dim ordre As Match = Regex.Match(requete, "^(.*?)\s+(ORDER\s+BY\s+[^()]*?)\s+(UNION\b.*?)\s*;?\s*$", options)
-            If ordre.Success Then
-                requete = ordre.Groups(1).Value & " " & ordre.Groups(3).Value & " " & ordre.Groups(2).Value & ";"
-            End If
             'SELECT TOP n => LIMIT n à la fin de ce SELECT
             Dim top As Match = Regex.Match(requete, motif_top, options)
             While top.Success

@@ -241,6 +241,34 @@ Public Class Base_Tests
         textes = Outils.executer_avec_dialogues(Sub() appeler(transfert, "transferer_thread"))
         Assert.Contains(texte("existeDejaRepertoireNonExistant"), textes.Single())
         transfert.Dispose()
+        'sans nom d'établissement, le nom par défaut ; la fenêtre fermée pendant la copie, la copie s'achève
+        Cl_Fonctions.ExecuterSQL(Cl_Commun.base_eleve, "UPDATE infos_etablissement SET libelle = NULL;")
+        For i As Integer = 1 To 200
+            File.WriteAllBytes(Cl_InfosApplication.repertoire_en_cours & Cl_Commun.repertoire_photos & i & "-1_normale" & Cl_Commun.extension_photos, New Byte(20000) {})
+        Next
+        Dim fenetre_principale As New Form With {.ShowInTaskbar = False}
+        fenetre_principale.Show()
+        Dim copie_finie As Boolean = False
+        textes = Outils.executer_avec_dialogues(Sub()
+                                                    Call New DraneDor.Form_transferer().ShowDialog()
+                                                    Dim fin As Date = Now.AddSeconds(20)
+                                                    While Now < fin
+                                                        If copie_finie AndAlso fin > Now.AddSeconds(1) Then fin = Now.AddSeconds(1)
+                                                        Application.DoEvents()
+                                                        Threading.Thread.Sleep(20)
+                                                    End While
+                                                End Sub, Sub(dialogue As Form)
+                                                             If TypeOf dialogue Is DraneDor.Form_transferer Then
+                                                                 lancer_transfert(dialogue)
+                                                                 dialogue.Close()
+                                                             Else
+                                                                 copie_finie = True
+                                                                 dialogue.Close()
+                                                             End If
+                                                         End Sub)
+        fenetre_principale.Close()
+        Assert.Contains(texte("transfertTermine"), textes.Last())
+        Assert.Equal(202, Directory.GetFiles(Path.Combine(destination_transfert, Cl_Fonctions.enlever_caracteres_speciaux(texte("etablissementScolaire")), "photos")).Length)
         Outils.executer_avec_dialogues(Sub() frm.fermer_connexion_base_eleves())
     End Sub
 
@@ -265,10 +293,10 @@ Public Class Base_Tests
             Dim t As String() = ligne.Split(";"c)
             Call New Cl_Eleve With {.nom = t(0), .classe = t(1), .est_frere_soeur = t(0) = "adam"}.Inserer()
         Next
-        'TOP n, CStr(), ORDER BY avant UNION et chaîne "" : les requêtes du programme telles quelles
+        'TOP n, CStr(), UNION et chaîne "" : les requêtes du programme telles quelles
         Assert.Equal("Toutes", valeur("SELECT ""Toutes"" as classe FROM (SELECT TOP 1 classe as laclasse FROM eleves) ORDER BY laclasse;"))
         Assert.Equal(3L, valeur("SELECT COUNT(*) as nombre_classes FROM (SELECT DISTINCT CStr(classe) FROM eleves);"))
-        Assert.Equal("", valeur("SELECT DISTINCT classe FROM eleves WHERE classe IS NOT NULL ORDER BY classe UNION SELECT DISTINCT """" FROM eleves WHERE classe IS NULL;"))
+        Assert.Equal("", valeur("SELECT DISTINCT classe FROM eleves WHERE classe IS NOT NULL UNION SELECT DISTINCT """" FROM eleves WHERE classe IS NULL ORDER BY classe;"))
         'textes comparés sans la casse, lettres accentuées rangées avec leur lettre
         Assert.Equal(2L, valeur("SELECT COUNT(*) as nb_classes FROM eleves WHERE classe = '6A';"))
         Dim eleves As New Cl_Eleves

@@ -26,6 +26,7 @@ Public Class Camera_Tests
         Cl_Commun.qualite_photo = 50
         Cl_Commun.qualite_photo_reduit = 25
         Cl_Commun.defilement_auto = False
+        Cl_Commun.supprimer_photos_complement = False
         Cl_Commun.temps_defilement_auto = 1
         DraneDor.Cl_Commun.nb_photos_prises = 0
         Environment.SetEnvironmentVariable("DRANEDOR_APPAREIL", appareil)
@@ -141,6 +142,15 @@ Public Class Camera_Tests
         Assert.True(attendre(Function() DraneDor.Cl_Commun.nb_photos_prises = 1))
         Assert.Equal(New Size(300, 200), dimensions(eleve().get_chemin_photo(Cl_Commun.TypePhoto.grand, 1)))
         Assert.Equal(New Size(75, 50), dimensions(eleve().get_chemin_photo(Cl_Commun.TypePhoto.reduit, 1)))
+        'l'histogramme ouvert, Oui remplace la photo et cache la fenêtre de l'histogramme
+        Dim histogramme As Form = CType(frm.GetType().GetField("frm_histogramme", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), Form)
+        histogramme.Show()
+        Outils.executer_avec_dialogues(Sub()
+                                           declencher(appareil, "IMG_0002.JPG", 40, 60)
+                                           attendre(Function() DraneDor.Cl_Commun.nb_photos_prises = 2)
+                                       End Sub, Outils.cliquer("Yes"))
+        Assert.Equal(New Size(30, 20), dimensions(eleve().get_chemin_photo(Cl_Commun.TypePhoto.grand, 1)))
+        Assert.False(histogramme.Visible)
     End Sub
 
     <Fact>
@@ -239,10 +249,19 @@ Public Class Camera_Tests
         choisir_complement(appareil)
         Assert.Equal(appareil, DraneDor.Cl_Commun.chemin_appareil_photo)
         Assert.Equal(DraneDor.Cl_Commun.couleur_detection_ok, bouton("btn_appareil").BackColor)
+        'une photo réduite restée à la place de la nouvelle est remplacée ; le fichier de l'appareil supprimé,
+        'la photo suivante arrivée avant le prochain passage est prise aussi
+        File.WriteAllBytes(eleve().get_chemin_photo(Cl_Commun.TypePhoto.reduit, 1), {1})
+        Cl_Commun.supprimer_photos_complement = True
+        Cl_Commun.nb_photos_par_eleve = 2
         declencher(appareil, "DSC_0001.JPG", 400, 600)
         Assert.True(attendre(Function() DraneDor.Cl_Commun.nb_photos_prises = 1))
+        declencher(appareil, "DSC_0002.JPG", 40, 60)
+        Assert.True(attendre(Function() DraneDor.Cl_Commun.nb_photos_prises = 2))
         Assert.Equal(New Size(300, 200), dimensions(eleve().get_chemin_photo(Cl_Commun.TypePhoto.grand, 1)))
         Assert.Equal(New Size(150, 100), dimensions(eleve().get_chemin_photo(Cl_Commun.TypePhoto.reduit, 1)))
+        Assert.Equal(New Size(30, 20), dimensions(eleve().get_chemin_photo(Cl_Commun.TypePhoto.grand, 2)))
+        Assert.Empty(Directory.GetFiles(appareil))
     End Sub
 
     <Fact>

@@ -145,6 +145,7 @@ Public Class Fiches_Tests
         Dim eleve As Cl_Eleve = frm.get_objet_lst_eleves().SelectedItem.Row(3)
         Dim fenetre As New DraneDor.Form_modifier(eleve, frm)
         Outils.executer_avec_dialogues(Sub() fenetre.Show())
+        Assert.Equal({"5B", "6A", "Personnels"}, CType(fenetre.Controls.Find("lst_classes", True)(0), ComboBox).Items.Cast(Of Object)().Select(Function(ligne) CStr(ligne(0))))
         fenetre.Controls.Find("txt_nom", True)(0).Text = "Dupond"
         fenetre.Controls.Find("lst_classes", True)(0).Text = "5B"
         fenetre.Controls.Find("txt_date_naissance", True)(0).Text = "2010-05-12"
@@ -156,6 +157,13 @@ Public Class Fiches_Tests
         Assert.Equal("5B|12/05/2010", valeur("SELECT classe || '|' || date_naissance FROM eleves WHERE nom = 'Dupond';"))
         Assert.Equal("5B", frm.get_objet_lst_classes().Text)
         Assert.Equal("Dupond Jean", frm.get_objet_lst_eleves().Text)
+        'le numéro d'un autre élève demande s'il faut écraser sa fiche ; Annuler garde les deux numéros
+        fenetre = New DraneDor.Form_modifier(frm.get_objet_lst_eleves().SelectedItem.Row(3), frm)
+        Outils.executer_avec_dialogues(Sub() fenetre.Show())
+        fenetre.Controls.Find("txt_numero", True)(0).Text = valeur("SELECT numero FROM eleves WHERE nom = 'Bernard';")
+        textes = appeler(fenetre, "modifier_eleve", Outils.cliquer(texte("genererNumerosAnnuler")))
+        Assert.Contains(texte("numeroElevesDejaExistant"), textes(0))
+        Assert.Equal("1", valeur("SELECT COUNT(*) FROM eleves WHERE numero = (SELECT numero FROM eleves WHERE nom = 'Bernard');"))
     End Sub
 
     <Fact>

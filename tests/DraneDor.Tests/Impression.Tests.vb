@@ -153,6 +153,10 @@ Public Class Impression_Tests
         champ("txt_hauteur_globale").Text = "200"
         Dim textes As List(Of String) = Outils.executer_avec_dialogues(Sub() appeler(general, "generer_trombinoscope"))
         Assert.Contains(textes, Function(t) t.Contains(Cl_Commun.langue.get_texte("saisieLargeurInvalide")))
+        'une largeur trop grande pour la page : le message d'erreur
+        champ("txt_largeur_globale").Text = "2000000000"
+        textes = Outils.executer_avec_dialogues(Sub() appeler(general, "generer_trombinoscope"))
+        Assert.Contains(textes, Function(t) t.Contains(Cl_Commun.langue.get_texte("erreurGenerationTrombiGenerique")))
 
         'la feuille que la fenêtre demande pour 300 x 200 mm
         Dim r As XMLReport = rapport(Sub() frm.imprimer_trombinoscope_generique_thread(True, New List(Of String) From {"6A", "6B"}, True, CInt(Math.Floor(300 * Cl_Commun.ratio_mm_pixel)), CInt(Math.Floor(200 * Cl_Commun.ratio_mm_pixel)), 0, 0))
@@ -160,6 +164,18 @@ Public Class Impression_Tests
         Assert.Equal(New Size(1181, 787), taille(r))
         Assert.Equal(4, textes_page(r.pages(0)).Where(Function(t) t = "6A").Count())
         Assert.Equal(3, textes_page(r.pages(0)).Where(Function(t) t = "6B").Count())
+    End Sub
+
+    <Fact>
+    Public Sub trombinoscope_sans_classe_choisie_le_message_puis_l_impression_suivante_est_acceptee()
+        Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale({New Cl_Eleve With {.numero = "1", .nom = "Nom", .classe = "6A"}})
+        fenetre.get_objet_lst_classes().SelectedIndex = -1
+        For Each essai As Integer In {1, 2}
+            Dim textes As List(Of String) = Outils.executer_avec_dialogues(Sub() appeler(fenetre, "imprimer_trombinoscope_classe"))
+            Assert.Contains(Cl_Commun.langue.get_texte("erreurPreparationAffichageCalrovioscope"), textes.Single())
+        Next
+        fenetre.fermer_connexion_base_eleves()
+        fenetre.Hide()
     End Sub
 
     <Fact>

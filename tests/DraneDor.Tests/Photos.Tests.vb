@@ -105,6 +105,11 @@ Public Class Photos_Tests
         appeler(fenetre, "supprimer_toutes_photos_eleve", False)
         Assert.Empty(Directory.GetFiles(Cl_InfosApplication.repertoire_en_cours & Cl_Commun.repertoire_photos))
         Assert.Equal(0, photos_affichees(fenetre))
+        'une suppression qui échoue (plus d'élève sélectionné) donne son message et ne reste pas en cours
+        fenetre.get_objet_lst_eleves().SelectedIndex = -1
+        Dim textes As List(Of String) = Outils.executer_avec_dialogues(Sub() appeler(fenetre, "supprimer_toutes_photos_eleve_delegate", True))
+        Assert.Contains(Cl_Commun.langue.get_texte("erreurSuppressionPhoto"), textes.Single())
+        Assert.False(DraneDor.Cl_Commun.suppression_photo_en_cours)
         fermer(fenetre)
     End Sub
 
@@ -197,6 +202,32 @@ Public Class Photos_Tests
         Assert.True(est_rouge(eleves(0).get_chemin_photo(Cl_Commun.TypePhoto.photo_eleve, 1)))
         Assert.True(eleves(1).photo_existe(1, Cl_Commun.TypePhoto.fidentite))
         Assert.Equal(0, eleves(2).get_nb_photos(Cl_Commun.TypePhoto.NORMALE))
+        fermer(fenetre)
+    End Sub
+
+    <Fact>
+    Public Sub j41_tuiles_restent_celles_des_eleves_apres_une_image_illisible_et_un_ignorer()
+        Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
+        Dim import As New DraneDor.Form_importer_asynchrone(fenetre)
+        Outils.executer_avec_dialogues(Sub() import.Show())
+        DirectCast(import.Controls.Find("lst_classes", True)(0), ComboBox).SelectedIndex = 0
+        Dim tuiles = Function(fichiers As String()) As List(Of DraneDor.Cl_Photo)
+                         Dim repertoire As String = Outils.nouveau_repertoire()
+                         For Each fichier As String In fichiers
+                             File.WriteAllBytes(Path.Combine(repertoire, fichier), If(fichier.StartsWith("illisible"), New Byte() {1, 2, 3}, image_jpeg(Color.Red, 30, 40)))
+                         Next
+                         import.Controls.Find("txt_repertoire", True)(0).Text = repertoire
+                         Outils.executer_avec_dialogues(Sub() appeler(import, "simuler"))
+                         Return import.Controls.Find("pnl_photos", True)(0).Controls.Cast(Of DraneDor.Cl_Photo)().ToList()
+                     End Function
+        ' une image illisible laisse son élève sans photo, les suivants gardent la leur
+        Dim photos As List(Of DraneDor.Cl_Photo) = tuiles({"a.jpg", "illisible.jpg", "z.jpg"})
+        Assert.Equal({"a.jpg", "", "z.jpg"}, photos.Select(Function(t) Path.GetFileName(t.chemin_fichier)))
+        ' le dernier absent, ignorer la première photo : le dernier reçoit le fichier qui suit le dernier utilisé
+        photos = tuiles({"a.jpg", "b.jpg", "c.jpg", "d.jpg"})
+        photos(2).ContextMenuStrip.Items(0).PerformClick()
+        photos(0).ContextMenuStrip.Items(1).PerformClick()
+        Assert.Equal({"b.jpg", Path.GetFileName(Cl_Commun.photo_eleve_absent), "c.jpg"}, photos.Select(Function(t) Path.GetFileName(t.chemin_fichier)))
         fermer(fenetre)
     End Sub
 
