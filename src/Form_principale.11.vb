@@ -261,8 +261,11 @@ Partial Public Class Form_principale
                                             ' photo.
                                             If Cl_Specifique.licence_appartient_groupe(Cl_Specifique.groupes.standard) Then
                                                 Control.CheckForIllegalCrossThreadCalls = False
+                                                Try
                                                 frm_export_permanent.exporter_photos_format(Cl_Commun.format_export_permanent, Cl_InfosApplication.repertoire_en_cours & Cl_InfosApplication.repertoire_photos_export_permanent, True, eleve.num_auto.ToString(), eleve.classe, Cl_Commun.creer_sous_repertoire_export_permanent, True)
+                                                Finally
                                                 Control.CheckForIllegalCrossThreadCalls = True
+                                                End Try
                                             End If
                                             chemin_photo_reduit = eleve.get_chemin_photo(TrombinoCommun.Cl_Commun.TypePhoto.reduit, numero_photo)
                                             File.Copy(fichier_photo.FullName, chemin_photo_reduit, True)
@@ -339,7 +342,6 @@ Partial Public Class Form_principale
             End While
         Catch ex_abort As ThreadAbortException
         Catch ex As Exception
-            Control.CheckForIllegalCrossThreadCalls = True
             Try
                 thread_afficher_attente.Abort()
                 Me.Invoke(New delegate_type(AddressOf cacher_label_attente))
@@ -443,8 +445,11 @@ Partial Public Class Form_principale
             Control.CheckForIllegalCrossThreadCalls = True
             If Cl_Specifique.licence_appartient_groupe(Cl_Specifique.groupes.standard) Then
                 Control.CheckForIllegalCrossThreadCalls = False
+                Try
                 frm_export_permanent.exporter_photos_format(Cl_Commun.format_export_permanent, Cl_InfosApplication.repertoire_en_cours & Cl_InfosApplication.repertoire_photos_export_permanent, True, eleve.num_auto.ToString(), eleve.classe, Cl_Commun.creer_sous_repertoire_export_permanent, True)
+                Finally
                 Control.CheckForIllegalCrossThreadCalls = True
+                End Try
             End If
             Logger.info(Me.Name, "recopier_une_photo_en_grand", "recherche mini a supprimer", Logger.TypeLog.normal)
             chemin_photo_mini = eleve.get_chemin_photo(TrombinoCommun.Cl_Commun.TypePhoto.mini, numero_photo)
@@ -468,7 +473,6 @@ Partial Public Class Form_principale
             Next
             End SyncLock
         Catch ex As Exception
-            Control.CheckForIllegalCrossThreadCalls = True
             Cl_Fonctions.affiche_erreur(TrombinoCommun.Cl_Commun.langue.get_texte("erreurCopieDeleguee"), ex.Message, "recopier_une_photo_en_grand", Me.Name, True)
         End Try
         Logger.info(Me.Name, "recopier_une_photo_en_grand", "fin", Logger.TypeLog.normal)

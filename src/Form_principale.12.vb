@@ -225,13 +225,16 @@ Partial Public Class Form_principale
             If Cl_Specifique.licence_appartient_groupe(Cl_Specifique.groupes.LYCEE_DRARATRO) = True Then
                 Dim nb_photos = eleve_en_cours.get_nb_photos(TrombinoCommun.Cl_Commun.TypePhoto.ELEVE)
                 ' Cross-thread checks are off only for the duration of supprimer_photos_draratro
-                ' and are turned back on afterwards.
+                ' and are turned back on afterwards, even when it fails.
                 System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
+                Try
                 ' Photo indexes start at 1, so photos 1 to nb_photos are covered.
                 For i = 1 To nb_photos
                     frm_export_permanent.supprimer_photos_draratro(eleve_en_cours, i)
                 Next
+                Finally
                 System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = True
+                End Try
             End If
 
             'suppression des photos
@@ -267,7 +270,6 @@ Partial Public Class Form_principale
             Cl_Commun.suppression_photo_en_cours = False
         Catch ex As Exception
             Cl_Commun.suppression_photo_en_cours = False
-            System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = True
             Cl_Fonctions.affiche_erreur(TrombinoCommun.Cl_Commun.langue.get_texte("erreurSuppressionPhoto"), ex.Message, "supprimer_toutes_photos_eleve_delegate", Me.Name, True)
         End Try
     End Sub
@@ -288,9 +290,12 @@ Partial Public Class Form_principale
 
             If Cl_Specifique.licence_appartient_groupe(Cl_Specifique.groupes.LYCEE_DRARATRO) = True Then
                 System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
+                Try
 
                 frm_export_permanent.supprimer_photos_draratro(eleve_en_cours, index_photo_a_supprimer)
+                Finally
                 System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = True
+                End Try
             End If
 
             'suppression de la photo
@@ -323,7 +328,6 @@ Partial Public Class Form_principale
             Cl_Commun.suppression_photo_en_cours = False
         Catch ex As Exception
             Cl_Commun.suppression_photo_en_cours = False
-            System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = True
             Cl_Fonctions.affiche_erreur("", ex.Message, "supprimer_photo_eleve_delegate", Me.Name, True)
         End Try
 

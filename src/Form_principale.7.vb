@@ -132,11 +132,14 @@ Partial Public Class Form_principale
                             ' Cross-thread checks are switched off only for the length of this one
                             ' export call and switched back on straight after.
                             Control.CheckForIllegalCrossThreadCalls = False
+                            Try
                             ' Both combos must have a selected value, otherwise ToString throws
                             ' and the Catch below reports the error. frm_export_permanent is the
                             ' form last created by exporter_photos_image92_ecole.
                             frm_export_permanent.exporter_photos_format(Cl_Commun.format_export_permanent, Cl_InfosApplication.repertoire_en_cours & Cl_InfosApplication.repertoire_photos_export_permanent, True, lst_eleves.SelectedValue.ToString(), lst_classes.SelectedValue.ToString(), Cl_Commun.creer_sous_repertoire_export_permanent, True)
+                            Finally
                             Control.CheckForIllegalCrossThreadCalls = True
+                            End Try
                         End If
 
                         'on actualise pour les classes commencees / finies
@@ -149,7 +152,6 @@ Partial Public Class Form_principale
                 End If
             End If
         Catch ex As Exception
-            Control.CheckForIllegalCrossThreadCalls = True
             Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("erreurPlacementPhotoEleveAbsent"), ex.Message, "placer_photo_eleve_absent", Me.Name, True)
         End Try
     End Sub
@@ -522,6 +524,7 @@ Partial Public Class Form_principale
                 frm_export_permanent.active_coche_toutes_les_classes(False)
 
                 Control.CheckForIllegalCrossThreadCalls = False
+                Try
 
                 Try
                     Dim sql As String = "SELECT * FROM infos_etablissement;"
@@ -599,15 +602,16 @@ Partial Public Class Form_principale
                 End If
 
                 ' Cross-thread checks stay off across all three exports and are switched back on
-                ' here, or in the Catch when an export fails.
+                ' here, also when an export fails.
+                Finally
                 Control.CheckForIllegalCrossThreadCalls = True
+                End Try
 
                 ' The message appears only after a folder was chosen. Cancelling the folder dialog
                 ' ends the method silently.
                 Cl_Fonctions.affiche_information("Exportation terminée", "exporter_photos_obnonex_ecole", Me.Name)
             End If
         Catch ex As Exception
-            Control.CheckForIllegalCrossThreadCalls = True
             Cl_Fonctions.affiche_erreur("Erreur d'exportation des photos pour l'établissement scolaire", ex.Message, "exporter_photos_obnonex_ecole", Me.Name, True)
         End Try
     End Sub

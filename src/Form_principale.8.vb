@@ -58,8 +58,9 @@ Partial Public Class Form_principale
 
 
                 ' This is a shared Control setting, so it turns the cross-thread check off for
-                ' every control in the process until it is set back below, or in the Catch.
+                ' every control in the process until it is set back below, also when the export fails.
                 CheckForIllegalCrossThreadCalls = False
+                Try
                 Try
                     Dim reader As OleDbDataReader
                     Dim sql As String = "SELECT * FROM infos_etablissement;"
@@ -114,13 +115,14 @@ Partial Public Class Form_principale
                     ' are skipped. Existing files are overwritten.
                     If TypeOf fsi Is System.IO.FileInfo Then System.IO.File.Copy(fsi.FullName, destFile, True)
                 Next
+                Finally
                 Windows.Forms.Control.CheckForIllegalCrossThreadCalls = True
+                End Try
                 TrombinoCommun.Cl_Fonctions.affiche_information("Exportation terminée", "exporter_photos_image92_labo", Me.Name)
 
             End If
 
         Catch ex As Exception
-            Windows.Forms.Control.CheckForIllegalCrossThreadCalls = True
             TrombinoCommun.Cl_Fonctions.affiche_erreur("Erreur d'exportation des photos pour le labo", ex.Message, "exporter_photos_image92_labo", Me.Name, True)
         End Try
     End Sub

@@ -70,6 +70,16 @@ Public Class Photos_Tests
         fenetre.Hide()
     End Sub
 
+    ''' <summary>
+    ''' Photos > Importer les photos d'un dossier, sur la première classe
+    ''' </summary>
+    Private Shared Function importer_photos(ByVal fenetre As DraneDor.Form_principale) As DraneDor.Form_importer_asynchrone
+        Dim import As New DraneDor.Form_importer_asynchrone(fenetre)
+        Outils.executer_avec_dialogues(Sub() import.Show())
+        DirectCast(import.Controls.Find("lst_classes", True)(0), ComboBox).SelectedIndex = 0
+        Return import
+    End Function
+
     Private Shared Function photos_affichees(ByVal fenetre As Form) As Integer
         Return fenetre.Controls.Find("pnl_photos_eleve", True)(0).Controls.OfType(Of PictureBox)().Count(Function(p) p.Name = "")
     End Function
@@ -186,10 +196,8 @@ Public Class Photos_Tests
         For Each nom_couleur In {("b.jpg", Color.Lime), ("a.jpg", Color.Red), ("c.jpg", Color.Blue)}
             File.WriteAllBytes(Path.Combine(repertoire, nom_couleur.Item1), image_jpeg(nom_couleur.Item2, 30, 40))
         Next
-        Dim import As New DraneDor.Form_importer_asynchrone(fenetre)
-        Outils.executer_avec_dialogues(Sub() import.Show())
+        Dim import As DraneDor.Form_importer_asynchrone = importer_photos(fenetre)
         import.Controls.Find("txt_repertoire", True)(0).Text = repertoire
-        DirectCast(import.Controls.Find("lst_classes", True)(0), ComboBox).SelectedIndex = 0
         Outils.executer_avec_dialogues(Sub() appeler(import, "simuler"))
         Dim tuiles As List(Of DraneDor.Cl_Photo) = import.Controls.Find("pnl_photos", True)(0).Controls.Cast(Of DraneDor.Cl_Photo)().ToList()
         Assert.Equal({"a.jpg", "b.jpg", "c.jpg"}, tuiles.Select(Function(t) Path.GetFileName(t.chemin_fichier)))
@@ -208,9 +216,7 @@ Public Class Photos_Tests
     <Fact>
     Public Sub j41_tuiles_restent_celles_des_eleves_apres_une_image_illisible_et_un_ignorer()
         Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
-        Dim import As New DraneDor.Form_importer_asynchrone(fenetre)
-        Outils.executer_avec_dialogues(Sub() import.Show())
-        DirectCast(import.Controls.Find("lst_classes", True)(0), ComboBox).SelectedIndex = 0
+        Dim import As DraneDor.Form_importer_asynchrone = importer_photos(fenetre)
         Dim tuiles = Function(fichiers As String()) As List(Of DraneDor.Cl_Photo)
                          Dim repertoire As String = Outils.nouveau_repertoire()
                          For Each fichier As String In fichiers
@@ -234,10 +240,8 @@ Public Class Photos_Tests
     <Fact>
     Public Sub j41_repertoire_sans_image_donne_le_message()
         Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
-        Dim import As New DraneDor.Form_importer_asynchrone(fenetre)
-        Outils.executer_avec_dialogues(Sub() import.Show())
+        Dim import As DraneDor.Form_importer_asynchrone = importer_photos(fenetre)
         import.Controls.Find("txt_repertoire", True)(0).Text = Outils.nouveau_repertoire()
-        DirectCast(import.Controls.Find("lst_classes", True)(0), ComboBox).SelectedIndex = 0
         Dim textes As List(Of String) = Outils.executer_avec_dialogues(Sub() appeler(import, "simuler"))
         Assert.Contains(textes, Function(t) t.Contains(Cl_Commun.langue.get_texte("selectionRepertoireImportPhotosSansPhotos")))
         Assert.True(import.Controls.Find("pnl_etape1", True)(0).Visible)
@@ -247,8 +251,7 @@ Public Class Photos_Tests
     <Fact>
     Public Sub j41_repertoire_sous_le_repertoire_de_travail_refuse()
         Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
-        Dim import As New DraneDor.Form_importer_asynchrone(fenetre)
-        Outils.executer_avec_dialogues(Sub() import.Show())
+        Dim import As DraneDor.Form_importer_asynchrone = importer_photos(fenetre)
         ' la fenêtre de dossier (celle qui a un arbre) est validée sur le chemin du champ, le message est fermé
         Dim choisir = Function(dossier As String) As List(Of String)
                           Directory.CreateDirectory(dossier)
