@@ -1,9 +1,9 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Base d'élèves : nouvelle base (J6), ouverture et mise à jour du schéma (J7), import de chaque format (J8),
-''' transfert (J9), parcours des classes et élèves (J10-J12), statistiques (J45) ; le dialecte Jet du
-''' remplacement d'OleDb et les clés de tri des chargements d'élèves.
+''' Base d'élèves : nouvelle base, ouverture et mise à jour du schéma, import de chaque format, transfert,
+''' parcours des classes et élèves, statistiques ; le dialecte Jet du remplacement d'OleDb et les clés de tri
+''' des chargements d'élèves.
 ''' </summary>
 Public Class Base_Tests
 

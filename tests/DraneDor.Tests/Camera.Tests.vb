@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Appareil photo : connexion (J28), prise MTP (J29), répertoire surveillé (J30), prise WIA (J31), défilement auto (J32).
+''' Appareil photo : connexion, prise MTP, répertoire surveillé, prise WIA, défilement auto.
 ''' L'appareil de remplacement est un dossier (DRANEDOR_APPAREIL pour MTP, DRANEDOR_APPAREIL_WIA pour WIA) :
 ''' chaque image qui y arrive est un déclenchement.
 ''' </summary>

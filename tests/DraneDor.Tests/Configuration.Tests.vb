@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Démarrage (J1) et configuration (J44) : le fichier ini, la langue et la fenêtre de configuration
+''' Démarrage et configuration : le fichier ini, la langue et la fenêtre de configuration
 ''' </summary>
 Public Class Configuration_Tests
 

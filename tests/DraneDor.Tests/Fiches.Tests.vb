@@ -1,8 +1,8 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Fiches des élèves : rechercher (J13), ajouter (J14), ajout rapide (J15), ajouter une classe (J16), modifier (J17),
-''' renommer une classe (J18), supprimer (J19), exporter la liste (J21), établissement (J22), numéros de photos (J42)
+''' Fiches des élèves : rechercher, ajouter, ajout rapide, ajouter une classe, modifier, renommer une classe,
+''' supprimer, exporter la liste, établissement, numéros de photos
 ''' </summary>
 Public Class Fiches_Tests
 

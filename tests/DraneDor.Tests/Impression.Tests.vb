@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports System.Xml.Linq
 
 ''' <summary>
-''' Impression (J20, J23-J27) : le XML que le programme construit d'une base de test, et les pages que XMLReport en tire
+''' Impression : le XML que le programme construit d'une base de test, et les pages que XMLReport en tire
 ''' </summary>
 Public Class Impression_Tests
     Implements IDisposable

@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 
 ''' <summary>
-''' Textes de l'interface (francais.lng), avis de démonstration (J5), raccourcis clavier (J47), à propos (J48)
+''' Textes de l'interface (francais.lng), avis de démonstration, raccourcis clavier, à propos
 ''' </summary>
 Public Class Langue_Tests
 

@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Groupes de licence (L1-L8) : la version de démonstration n'en accorde aucun ; les travaux des groupes
+''' Groupes de licence : la version de démonstration n'en accorde aucun ; les travaux des groupes
 ''' sont appelés derrière la vérification, par les méthodes du programme que le contrôle garde.
 ''' </summary>
 Public Class Licence_Tests
@@ -31,7 +31,7 @@ Public Class Licence_Tests
     End Function
 
     ''' <summary>
-    ''' Export du groupe (L2, L3) : la fenêtre de dossier est validée sur dossier, les autres fermées
+    ''' Export du groupe : la fenêtre de dossier est validée sur dossier, les autres fermées
     ''' </summary>
     Private Shared Function exporter(ByVal fenetre As DraneDor.Form_principale, ByVal methode As String, ByVal dossier As String) As List(Of String)
         DirectCast(GetType(DraneDor.Form_principale).GetProperty("dlg_repertoire_photos", drapeaux).GetValue(fenetre), FolderBrowserDialog).SelectedPath = dossier
@@ -43,7 +43,7 @@ Public Class Licence_Tests
     End Function
 
     ''' <summary>
-    ''' L7 : la fenêtre d'export permanent telle que charger_formulaire_specifique la prépare
+    ''' La fenêtre d'export permanent telle que charger_formulaire_specifique la prépare
     ''' </summary>
     Private Shared Function export_permanent(ByVal fenetre As DraneDor.Form_principale) As Form_exporter_photos
         Dim frm As New Form_exporter_photos(fenetre, Cl_Commun.infos_application)
@@ -55,7 +55,7 @@ Public Class Licence_Tests
     End Function
 
     ''' <summary>
-    ''' L4, L5 : l'appel des blocs gardés (FP.11, FP.7) pour l'élève et la classe sélectionnés
+    ''' L'appel des blocs gardés pour l'élève et la classe sélectionnés
     ''' </summary>
     Private Shared Sub exporter_permanent(ByVal fenetre As DraneDor.Form_principale, ByVal frm As Form_exporter_photos)
         frm.exporter_photos_format(DraneDor.Cl_Commun.format_export_permanent, Cl_InfosApplication.repertoire_en_cours & Cl_InfosApplication.repertoire_photos_export_permanent, True, fenetre.get_objet_lst_eleves().SelectedValue.ToString(), fenetre.get_objet_lst_classes().SelectedValue.ToString(), DraneDor.Cl_Commun.creer_sous_repertoire_export_permanent, True)
@@ -106,7 +106,7 @@ Public Class Licence_Tests
     End Sub
 
     <Fact>
-    Public Sub l1_frere_soeur_copie_puis_suppression()
+    Public Sub frere_soeur_copie_puis_suppression()
         Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
         Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "3A", 0)
         fenetre.Controls.Find("btn_frere_soeur", True)(0).Visible = True
@@ -124,7 +124,7 @@ Public Class Licence_Tests
     End Sub
 
     <Fact>
-    Public Sub l2_export_ecole_alphabetique_par_classe_et_ine()
+    Public Sub export_ecole_alphabetique_par_classe_et_ine()
         Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
         ecrire_photo(Outils.selectionner(fenetre, "3A", 0), 1)
         ecrire_photo(Outils.selectionner(fenetre, "4B", 0), 1)
@@ -140,7 +140,7 @@ Public Class Licence_Tests
     End Sub
 
     <Fact>
-    Public Sub l3_export_labo_et_copie_du_trombino()
+    Public Sub export_labo_et_copie_du_trombino()
         Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
         Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "3A", 0)
         ecrire_photo(eleve, 1)
@@ -155,7 +155,7 @@ Public Class Licence_Tests
     End Sub
 
     <Fact>
-    Public Sub l4_l7_nouvelle_photo_exportee_dans_l_export_permanent()
+    Public Sub nouvelle_photo_exportee_dans_l_export_permanent()
         Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
         Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "3A", 1)
         Dim frm As Form_exporter_photos = export_permanent(fenetre)
@@ -170,7 +170,7 @@ Public Class Licence_Tests
     End Sub
 
     <Fact>
-    Public Sub l5_absent_exporte_dans_l_export_permanent()
+    Public Sub absent_exporte_dans_l_export_permanent()
         Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
         Outils.selectionner(fenetre, "4B", 0)
         Dim frm As Form_exporter_photos = export_permanent(fenetre)
@@ -181,7 +181,7 @@ Public Class Licence_Tests
     End Sub
 
     <Fact>
-    Public Sub l6_suppression_des_photos_repercutee_dans_l_export()
+    Public Sub suppression_des_photos_repercutee_dans_l_export()
         Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
         Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "3A", 0)
         Dim frm As Form_exporter_photos = export_permanent(fenetre)
@@ -189,7 +189,7 @@ Public Class Licence_Tests
             ecrire_photo(eleve, i)
         Next
         exporter_permanent(fenetre, frm)
-        ' Une photo (J34), puis toutes (J33) : photos 1 à nb_photos
+        ' Une photo, puis toutes : photos 1 à nb_photos
         frm.supprimer_photos_draratro(eleve, 2)
         appeler(fenetre, "supprimer_photo_eleve_delegate", Nothing, {2, False})
         Assert.False(File.Exists(exporte("3A", "DURAND Alice-2")))
@@ -203,7 +203,7 @@ Public Class Licence_Tests
     End Sub
 
     <Fact>
-    Public Sub l8_modification_deplace_la_photo_nominative()
+    Public Sub modification_deplace_la_photo_nominative()
         Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
         Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "3A", 1)
         Dim ancienne As String = eleve.get_chemin_photo_nominative(-1)

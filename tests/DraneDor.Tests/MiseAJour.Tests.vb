@@ -2,7 +2,7 @@ Imports System.Diagnostics
 Imports System.Reflection
 
 ''' <summary>
-''' Avis de mise à jour (J4), envoi du diagnostic au support (J3) et aide (J46), avec le serveur de
+''' Avis de mise à jour, envoi du diagnostic au support et aide, avec le serveur de
 ''' remplacement (stubs/serveur) lancé sur un port libre de 127.0.0.1.
 ''' </summary>
 Public Class MiseAJour_Tests

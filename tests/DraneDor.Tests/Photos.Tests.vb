@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Photos d'un élève (J10, J33-J41, J43) : affichage, suppression, absent, meilleure photo, rotation, zoom,
+''' Photos d'un élève : affichage, suppression, absent, meilleure photo, rotation, zoom,
 ''' histogramme, photo de classe, import d'un répertoire, export ; puis les règles sur lesquelles ils reposent.
 ''' </summary>
 Public Class Photos_Tests
@@ -87,7 +87,7 @@ Public Class Photos_Tests
 
 #Region "Travaux"
     <Fact>
-    Public Sub j10_photos_affichees_avec_icones_et_j34_suppression_renumerote()
+    Public Sub photos_affichees_avec_icones_et_suppression_renumerote()
         Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
         Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "4B", 0)
         ecrire_photo(eleve, 1, Color.Red)
@@ -107,7 +107,7 @@ Public Class Photos_Tests
     End Sub
 
     <Fact>
-    Public Sub j33_supprimer_photo_efface_toutes_les_photos()
+    Public Sub supprimer_photo_efface_toutes_les_photos()
         Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
         Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "4B", 0)
         ecrire_photo(eleve, 1, Color.Red)
@@ -124,7 +124,7 @@ Public Class Photos_Tests
     End Sub
 
     <Fact>
-    Public Sub j35_absent_devient_photo_et_classe_finie()
+    Public Sub absent_devient_photo_et_classe_finie()
         Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
         Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "4B", 1)
         ecrire_photo(Outils.selectionner(fenetre, "4B", 0), 1, Color.Red)
@@ -139,7 +139,7 @@ Public Class Photos_Tests
     End Sub
 
     <Fact>
-    Public Sub j36_meilleure_photo_devient_photo_1_j37_rotation_j38_zoom_j39_histogramme()
+    Public Sub meilleure_photo_devient_photo_1_rotation_zoom_histogramme()
         Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
         Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "4B", 0)
         ecrire_photo(eleve, 1, Color.Blue)
@@ -165,7 +165,7 @@ Public Class Photos_Tests
     End Sub
 
     <Fact>
-    Public Sub j40_parcourir_place_la_photo_de_classe_avec_loupe()
+    Public Sub parcourir_place_la_photo_de_classe_avec_loupe()
         Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
         Dim eleve As Cl_Eleve = Outils.selectionner(fenetre, "3A", 0)
         Dim source As String = Path.Combine(Outils.nouveau_repertoire(), "classe.jpg")
@@ -190,7 +190,7 @@ Public Class Photos_Tests
     End Sub
 
     <Fact>
-    Public Sub j41_import_repertoire_avec_absent_et_pas_de_photo()
+    Public Sub import_repertoire_avec_absent_et_pas_de_photo()
         Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
         Dim repertoire As String = Outils.nouveau_repertoire()
         For Each nom_couleur In {("b.jpg", Color.Lime), ("a.jpg", Color.Red), ("c.jpg", Color.Blue)}
@@ -214,7 +214,7 @@ Public Class Photos_Tests
     End Sub
 
     <Fact>
-    Public Sub j41_tuiles_restent_celles_des_eleves_apres_une_image_illisible_et_un_ignorer()
+    Public Sub import_tuiles_restent_celles_des_eleves_apres_une_image_illisible_et_un_ignorer()
         Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
         Dim import As DraneDor.Form_importer_asynchrone = importer_photos(fenetre)
         Dim tuiles = Function(fichiers As String()) As List(Of DraneDor.Cl_Photo)
@@ -238,7 +238,7 @@ Public Class Photos_Tests
     End Sub
 
     <Fact>
-    Public Sub j41_repertoire_sans_image_donne_le_message()
+    Public Sub import_repertoire_sans_image_donne_le_message()
         Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
         Dim import As DraneDor.Form_importer_asynchrone = importer_photos(fenetre)
         import.Controls.Find("txt_repertoire", True)(0).Text = Outils.nouveau_repertoire()
@@ -249,7 +249,7 @@ Public Class Photos_Tests
     End Sub
 
     <Fact>
-    Public Sub j41_repertoire_sous_le_repertoire_de_travail_refuse()
+    Public Sub import_repertoire_sous_le_repertoire_de_travail_refuse()
         Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
         Dim import As DraneDor.Form_importer_asynchrone = importer_photos(fenetre)
         ' la fenêtre de dossier (celle qui a un arbre) est validée sur le chemin du champ, le message est fermé
@@ -265,7 +265,7 @@ Public Class Photos_Tests
     End Sub
 
     <Fact>
-    Public Sub j43_exporter_les_photos_des_eleves_coches()
+    Public Sub exporter_les_photos_des_eleves_coches()
         Dim fenetre As DraneDor.Form_principale = Outils.ouvrir_principale(eleves_base())
         ecrire_photo(Outils.selectionner(fenetre, "3A", 0), 1, Color.Red)
         ecrire_photo(Outils.selectionner(fenetre, "4B", 0), 1, Color.Blue)
