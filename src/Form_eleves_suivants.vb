@@ -16,11 +16,11 @@ Public Class Form_eleves_suivants
         frm_principale = form_principale
     End Sub
 
-    Private Sub Form_stats_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Form_eleves_suivants_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         charger_formulaire()
     End Sub
 
-    Private Sub Form_stats_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
+    Private Sub Form_eleves_suivants_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
         touches_raccourci(e)
     End Sub
 

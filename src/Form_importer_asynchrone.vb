@@ -16,7 +16,7 @@ Public Class Form_importer_asynchrone
 #End Region
 
 #Region "Evènements de la form"
-    Private Sub Form_modifier_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Form_importer_asynchrone_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         charger_formulaire()
     End Sub
     Private Sub btn_annuler_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_annuler.evenement_click
@@ -451,7 +451,7 @@ Public Class Form_importer_asynchrone
 
         Try
             Dim photo_cliquee As Cl_Photo = sender
-            Dim photo_courante, photo_precedente As Cl_Photo
+            Dim photo_courante, photo_suivante As Cl_Photo
 
 
             ' With a single tile there is nothing to shift, and the tile is left unchanged.
@@ -476,10 +476,10 @@ Public Class Form_importer_asynchrone
                     Dim chemin_fichier_ignore As String = photo_cliquee.chemin_fichier
                     For numero_photo_deplacement As Integer = index To pnl_photos.Controls.Count - 2
                         photo_courante = pnl_photos.Controls(numero_photo_deplacement)
-                        photo_precedente = pnl_photos.Controls(numero_photo_deplacement + 1)
+                        photo_suivante = pnl_photos.Controls(numero_photo_deplacement + 1)
 
-                        photo_courante.chemin_fichier = photo_precedente.chemin_fichier
-                        photo_courante.texte_tooltip = photo_precedente.texte_tooltip
+                        photo_courante.chemin_fichier = photo_suivante.chemin_fichier
+                        photo_courante.texte_tooltip = photo_suivante.texte_tooltip
                     Next
 
                     'Une fois le décalage effectué, la dernière photo reçoit le fichier qui succède à la dernière photo existante

@@ -196,13 +196,13 @@ Public Class Form_modifier
             If ok_maj = True Then
                 'on déplace l'ancienne photo nominative si besoin
                 If TrombinoCommun.Cl_Specifique.licence_appartient_groupe(TrombinoCommun.Cl_Specifique.groupes.QUANEREN) = True Then
-                    Dim nouveau_nom_photo_nominative As String = eleve.repertoire_photo_nominative
+                    Dim nouveau_repertoire_photo_nominative As String = eleve.repertoire_photo_nominative
                     Dim path_photo As String = eleve_modifie.get_chemin_photo_nominative(-1)
                     Dim nouvelle_photo As String = eleve.get_chemin_photo_nominative(-1)
 
                     ' Nothing moves when the path is unchanged or the old file is absent.
                     If File.Exists(path_photo) And path_photo <> nouvelle_photo Then
-                        If Directory.Exists(nouveau_nom_photo_nominative) = False Then Directory.CreateDirectory(nouveau_nom_photo_nominative)
+                        If Directory.Exists(nouveau_repertoire_photo_nominative) = False Then Directory.CreateDirectory(nouveau_repertoire_photo_nominative)
                         ' File.Copy does not overwrite and throws if the target exists. This runs
                         ' before the UPDATE, so such a failure leaves the row unchanged and goes
                         ' to the Catch.

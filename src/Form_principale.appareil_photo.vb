@@ -59,7 +59,7 @@ Partial Public Class Form_principale
                     Exit For
                 Next
             End If
-            If listePeripheriques.APreipheriqueConnecte() Or Cl_Commun.handle_appareil_photo IsNot Nothing Then
+            If listePeripheriques.APeripheriqueConnecte() Or Cl_Commun.handle_appareil_photo IsNot Nothing Then
                 btn_appareil.Text = Cl_Commun.langue.get_texte("appareilConnecte")
                 btn_appareil.BackColor = Cl_Commun.couleur_detection_ok
             Else

@@ -488,19 +488,19 @@ Partial Public Class Form_principale
                 Dim infos_fichier As New FileInfo(chemin_photo)
                 Dim taille_fichier_initial As Long = infos_fichier.Length
                 Dim fichier_photo_pret As Boolean = False
-                Dim nb_erreurs_max As Integer = 10
-                Dim nb_erreur As Integer = 0
+                Dim nb_essais_max As Integer = 10
+                Dim nb_essais As Integer = 0
                 ' This waits until the file size matches the size read before the loop, checking
                 ' every 50 ms, at most 10 times (about 0.5 s). After the tenth try the photo is
                 ' loaded whatever its size. Because this method is reached through Invoke, the
                 ' waits run on the UI thread.
-                While Not fichier_photo_pret And nb_erreur < nb_erreurs_max
+                While Not fichier_photo_pret And nb_essais < nb_essais_max
                     Thread.Sleep(50)
                     infos_fichier = New FileInfo(chemin_photo)
                     If infos_fichier.Length = taille_fichier_initial Then
                         fichier_photo_pret = True
                     End If
-                    nb_erreur += 1
+                    nb_essais += 1
                 End While
 
                 'on ouvre le fichier en le copiant dans un flux de mémoire, pour ne pas verrouiller le fichier ensuite

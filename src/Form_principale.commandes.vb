@@ -295,8 +295,8 @@ Partial Public Class Form_principale
                 'aucune BDD chargee
                 Cl_Fonctions.affiche_information(Cl_Commun.langue.get_texte("aucuneBDDEleveSelectionnee"), "ouvrir_transferer", Me.Name)
             Else
-                Dim frm_import_photo As New Form_transferer
-                frm_import_photo.ShowDialog()
+                Dim frm_transferer As New Form_transferer
+                frm_transferer.ShowDialog()
             End If
         Catch ex As Exception
             Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("erreurOuvertureFenetre") & " """ & Cl_Commun.langue.get_texte("titreTransfert") & """. " & Cl_Commun.langue.get_texte("veuillezRecommencer"), ex.Message, "ouvrir_transferer", Me.Name, True)

@@ -308,8 +308,8 @@ Partial Public Class Form_principale
     'pivoter la photo
     Private Sub pivoter_photo_eleve(chemin_photo As String, est_gauche As Boolean)
         Try
-            ' A Bitmap built from a path keeps the file open until it is disposed. It is disposed
-            ' before the FileStream below recreates the same path.
+            ' The Bitmap is read from a copy of the file in memory, so the file is not held open when
+            ' the FileStream below recreates the same path.
             Dim bmp_img As New Bitmap(New MemoryStream(File.ReadAllBytes(chemin_photo)))
             Dim bmp_img_source As Bitmap
             Dim grp_img As Graphics
@@ -471,9 +471,9 @@ Partial Public Class Form_principale
         Dim h_reel As Integer = 0
 
         'incrémenter variable, on quitte quand elle ne s'améliore plus
-        Dim nb_colonnes As Integer = 1
+        Dim nb_lignes As Integer = 1
 
-        Dim nb_colonnes_totales As Integer
+        Dim nb_colonnes As Integer
         Dim ligne_entree As Integer
         Dim colonne_entree As Integer
 
@@ -489,17 +489,17 @@ Partial Public Class Form_principale
                 'sur des écrans hauts (plus grands que larges)
                 While w_reel >= result_width And h_reel >= result_height
 
-                    ' nb_colonnes divides the panel height, and nb_colonnes_totales = ceil(n /
-                    ' nb_colonnes) divides its width. Each pass keeps the layout if neither side
+                    ' nb_lignes divides the panel height, and nb_colonnes = ceil(n / nb_lignes)
+                    ' divides its width. Each pass keeps the layout if neither side
                     ' shrinks, then tries one more. The first pass always wins because the results
                     ' start at 0. Example: 4 photos of 400x300 in an 800x600 panel with spacing 10
                     ' give 195x146 for 1, 393x295 for 2, then 260x195 for 3, which stops the loop.
-                    nb_colonnes_totales = Math.Ceiling(nb_photos_dans_panel / nb_colonnes)
+                    nb_colonnes = Math.Ceiling(nb_photos_dans_panel / nb_lignes)
 
                     'déduction de la largeur et du nombre de colonnes max
                     'on enlève un petit espace entre deux images
-                    w_max = pnl_photos_eleve.Width / nb_colonnes_totales - Cl_Commun.espace_entre_photos_eleve / 2
-                    h_max = pnl_photos_eleve.Height / nb_colonnes - Cl_Commun.espace_entre_photos_eleve / 2
+                    w_max = pnl_photos_eleve.Width / nb_colonnes - Cl_Commun.espace_entre_photos_eleve / 2
+                    h_max = pnl_photos_eleve.Height / nb_lignes - Cl_Commun.espace_entre_photos_eleve / 2
 
                     'initialisation du test pour la largeur
                     w_reel = w_max
@@ -521,28 +521,28 @@ Partial Public Class Form_principale
                     If w_reel >= result_width And h_reel >= result_height Then
                         result_width = w_reel
                         result_height = h_reel
-                        nb_colonnes += 1
+                        nb_lignes += 1
                     End If
 
                 End While
 
-                'problème de dépassement donc on recule d'une colonne
-                If nb_colonnes > 1 Then nb_colonnes -= 1
+                'problème de dépassement donc on recule d'une ligne
+                If nb_lignes > 1 Then nb_lignes -= 1
 
                 'détermination des positions
-                nb_colonnes_totales = Math.Ceiling(nb_photos_dans_panel / nb_colonnes)
+                nb_colonnes = Math.Ceiling(nb_photos_dans_panel / nb_lignes)
                 ' Positions are 1-based and fill left to right. With 2 per row, position 3 is row
                 ' 2, column 1.
-                ligne_entree = Math.Ceiling(position / nb_colonnes_totales)
-                colonne_entree = ((position - 1) Mod nb_colonnes_totales) + 1
+                ligne_entree = Math.Ceiling(position / nb_colonnes)
+                colonne_entree = ((position - 1) Mod nb_colonnes) + 1
 
                 'redimensionnement
                 img.Width = result_width
                 img.Height = result_height
 
                 'positionnement
-                totalw = (pnl_modele_largeur.Width - (nb_colonnes_totales * img.Width) - ((nb_colonnes_totales - 1) * Cl_Commun.espace_entre_photos_eleve / 2)) / 2
-                totalh = (pnl_modele_largeur.Height - (nb_colonnes * img.Height) - ((nb_colonnes - 1) * Cl_Commun.espace_entre_photos_eleve / 2)) / 2
+                totalw = (pnl_modele_largeur.Width - (nb_colonnes * img.Width) - ((nb_colonnes - 1) * Cl_Commun.espace_entre_photos_eleve / 2)) / 2
+                totalh = (pnl_modele_largeur.Height - (nb_lignes * img.Height) - ((nb_lignes - 1) * Cl_Commun.espace_entre_photos_eleve / 2)) / 2
                 img.Top = totalh + ((ligne_entree - 1) * (img.Height + Cl_Commun.espace_entre_photos_eleve / 2))
                 img.Left = totalw + ((colonne_entree - 1) * (img.Width + Cl_Commun.espace_entre_photos_eleve / 2))
 
@@ -550,28 +550,23 @@ Partial Public Class Form_principale
 
                 'ajout de la picture box qui va permettre de supprimer l'image si besoin
                 Dim chemin_photo_eleve As String = eleve.get_chemin_photo(TrombinoCommun.Cl_Commun.TypePhoto.trombine, position)
-                Dim imgx As PictureBox = get_img_supprimer_photo_eleve(img, chemin_photo_eleve, position)
-                pnl_photos_eleve.Controls.Add(imgx)
+                pnl_photos_eleve.Controls.Add(get_img_supprimer_photo_eleve(img, chemin_photo_eleve, position))
 
                 'ajout de la picture box qui va permettre de choisir la meilleure photo
                 'si une seule photo, pas le bouton
                 If nb_photos_dans_panel > 1 Then
 
-                    Dim imgy As PictureBox = get_img_meilleure_photo_eleve(img, position)
-                    pnl_photos_eleve.Controls.Add(imgy)
+                    pnl_photos_eleve.Controls.Add(get_img_meilleure_photo_eleve(img, position))
 
                 End If
 
                 'ajout des boutons de rotation
-                Dim imgzg As PictureBox = get_img_rotation_photo_eleve(img, chemin_photo_eleve, True)
-                pnl_photos_eleve.Controls.Add(imgzg)
+                pnl_photos_eleve.Controls.Add(get_img_rotation_photo_eleve(img, chemin_photo_eleve, True))
 
-                Dim imgzd As PictureBox = get_img_rotation_photo_eleve(img, chemin_photo_eleve, False)
-                pnl_photos_eleve.Controls.Add(imgzd)
+                pnl_photos_eleve.Controls.Add(get_img_rotation_photo_eleve(img, chemin_photo_eleve, False))
 
                 'ajout du bouton d'affichage de l'histogramme
-                Dim imgh As PictureBox = get_img_histogramme_photo_eleve(img, chemin_photo_eleve)
-                pnl_photos_eleve.Controls.Add(imgh)
+                pnl_photos_eleve.Controls.Add(get_img_histogramme_photo_eleve(img, chemin_photo_eleve))
 
                 'ajout du zoom sur la photo
                 img.Tag = position
@@ -588,31 +583,31 @@ Partial Public Class Form_principale
     Private Sub creer_bulles_aide()
         Try
             'bulle aide accès eleve lie au photos
-            Dim aide_accedes_eleve As New ToolTip()
-            Dim aide_accedern_eleve As New ToolTip()
-            Dim aide_affichers_eleves As New ToolTip()
+            Dim aide_acceder_premier_eleve As New ToolTip()
+            Dim aide_acceder_dernier_eleve As New ToolTip()
+            Dim aide_afficher_eleves_suivants As New ToolTip()
 
 
             'definition du texte d aide accès eleve lie au photos
-            aide_accedes_eleve.AutoPopDelay = 5000
-            aide_accedes_eleve.InitialDelay = 500
-            aide_accedes_eleve.ReshowDelay = 50
-            aide_accedes_eleve.ShowAlways = True
-            aide_accedes_eleve.SetToolTip(btn_eleve_premier, langue.get_texte("accederPremierEleve"))
+            aide_acceder_premier_eleve.AutoPopDelay = 5000
+            aide_acceder_premier_eleve.InitialDelay = 500
+            aide_acceder_premier_eleve.ReshowDelay = 50
+            aide_acceder_premier_eleve.ShowAlways = True
+            aide_acceder_premier_eleve.SetToolTip(btn_eleve_premier, langue.get_texte("accederPremierEleve"))
 
             'definition du texte d aide accès eleve lie au photos
-            aide_accedern_eleve.AutoPopDelay = 5000
-            aide_accedern_eleve.InitialDelay = 500
-            aide_accedern_eleve.ReshowDelay = 50
-            aide_accedern_eleve.ShowAlways = True
-            aide_accedern_eleve.SetToolTip(btn_eleve_dernier, langue.get_texte("accederDernierEleve"))
+            aide_acceder_dernier_eleve.AutoPopDelay = 5000
+            aide_acceder_dernier_eleve.InitialDelay = 500
+            aide_acceder_dernier_eleve.ReshowDelay = 50
+            aide_acceder_dernier_eleve.ShowAlways = True
+            aide_acceder_dernier_eleve.SetToolTip(btn_eleve_dernier, langue.get_texte("accederDernierEleve"))
 
             'definition du texte d aide accès eleve lie au photos
-            aide_affichers_eleves.AutoPopDelay = 5000
-            aide_affichers_eleves.InitialDelay = 500
-            aide_affichers_eleves.ReshowDelay = 50
-            aide_affichers_eleves.ShowAlways = True
-            aide_affichers_eleves.SetToolTip(btn_eleves_suivants_nouvelle_fenetre, langue.get_texte("aideAfficherElevesSuivantsNouvelleFenetre"))
+            aide_afficher_eleves_suivants.AutoPopDelay = 5000
+            aide_afficher_eleves_suivants.InitialDelay = 500
+            aide_afficher_eleves_suivants.ReshowDelay = 50
+            aide_afficher_eleves_suivants.ShowAlways = True
+            aide_afficher_eleves_suivants.SetToolTip(btn_eleves_suivants_nouvelle_fenetre, langue.get_texte("aideAfficherElevesSuivantsNouvelleFenetre"))
         Catch ex As Exception
             affiche_erreur(langue.get_texte("erreurCreationInfosBulles"), ex.Message, "creer_bulles_aide", Name, True)
         End Try
@@ -659,7 +654,7 @@ Partial Public Class Form_principale
             ' Polls the camera every 500 ms with GetDeviceInfo, and a response with no data counts
             ' as a disconnect. Any exception closes the connection and shows the error on the UI
             ' thread. If listePeripheriques reports no device, the loop simply ends with neither.
-            While estconnecte And listePeripheriques.APreipheriqueConnecte()
+            While estconnecte And listePeripheriques.APeripheriqueConnecte()
                 Dim mtpResponse As WpdMtpLib.MtpResponse = Cl_Commun.wpd_command.Execute(WpdMtpLib.MtpOperationCode.GetDeviceInfo, Nothing, Nothing)
                 If mtpResponse.Data Is Nothing Then Throw New Exception("Disconnected")
 

@@ -56,7 +56,7 @@ Partial Public Class Form_principale
     Private Sub generer_numeros_photo()
         Try
 
-            Dim cls As New Cl_Eleves
+            Dim liste_eleves As New Cl_Eleves
             Dim req As String
             Dim dr As OleDbDataReader
             Dim mon_eleve As Cl_Eleve
@@ -96,10 +96,10 @@ Partial Public Class Form_principale
 
             If req_continuer Then
                 'initialisation du liste avec tous les élèves
-                cls.ChargerElevesClasses(New List(Of String), Cl_Commun.base_eleve, Cl_Eleve.champ.statut, Cl_Eleve.champ.classe, Cl_Eleve.champ.nom)
+                liste_eleves.ChargerElevesClasses(New List(Of String), Cl_Commun.base_eleve, Cl_Eleve.champ.statut, Cl_Eleve.champ.classe, Cl_Eleve.champ.nom)
 
                 'on met à jour les num photo
-                For Each mon_eleve In cls
+                For Each mon_eleve In liste_eleves
                     ' Numbering always restarts at 1 and overwrites earlier numbers. For example,
                     ' three pupils get 1, 2 and 3, whatever numbers they had before.
                     compteur += 1
@@ -360,7 +360,7 @@ Partial Public Class Form_principale
                 If Not lbl_chargement.Visible Then
 
                     Dim dt As New DataTable
-                    Dim cls As New Cl_Eleves
+                    Dim liste_eleves As New Cl_Eleves
                     Dim mon_eleve As Cl_Eleve
                     Dim index As Integer
 
@@ -384,10 +384,10 @@ Partial Public Class Form_principale
 
 
                         'récupère tous les élèves dans la combobox
-                        cls.ChargerElevesClasse(CType(lst_classes.SelectedValue.ToString(), String), Cl_Commun.base_eleve, Cl_Eleve.champ.classe, Cl_Eleve.champ.nom)
+                        liste_eleves.ChargerElevesClasse(lst_classes.SelectedValue.ToString(), Cl_Commun.base_eleve, Cl_Eleve.champ.classe, Cl_Eleve.champ.nom)
 
                         'charge les élèves dans la liste
-                        For Each mon_eleve In cls
+                        For Each mon_eleve In liste_eleves
 
                             dt.Rows.Add(dt.NewRow())
                             index = dt.Rows.Count - 1
@@ -545,7 +545,7 @@ Partial Public Class Form_principale
             ' in listePeripheriques. Otherwise the branch below closes the connection.
             If Cl_Commun.handle_appareil_photo Is Nothing _
                     And Cl_Commun.chemin_appareil_photo = "" _
-                    And Not Me.listePeripheriques.APreipheriqueConnecte() Then
+                    And Not Me.listePeripheriques.APeripheriqueConnecte() Then
 
                 'Ici si on a pas trouvé avec la détection automatique
 

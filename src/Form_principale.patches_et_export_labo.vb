@@ -15,26 +15,26 @@ Partial Public Class Form_principale
     ''' </summary>
     Private Sub exporter_photos_image92_labo()
         Try
-            Dim particule_avant As String
-            particule_avant = String.Empty
-            Dim option_enfant As Boolean
-            option_enfant = False
+            Dim code_ecole As String
+            code_ecole = String.Empty
+            Dim faut_traiter_particules As Boolean
+            faut_traiter_particules = False
             Dim option_particule_avant As Boolean = False
             Dim option_particule_apres As Boolean = False
 
             Dim eleves_classe As TrombinoCommun.Cl_Eleves
             eleves_classe = New TrombinoCommun.Cl_Eleves()
-            eleves_classe.ChargerElevesClasses(New List(Of String), TrombinoCommun.Cl_Commun.base_eleve, 4, TrombinoCommun.Cl_Eleve.champ.classe, 0, 0)
+            eleves_classe.ChargerElevesClasses(New List(Of String), TrombinoCommun.Cl_Commun.base_eleve, TrombinoCommun.Cl_Eleve.champ.statut, TrombinoCommun.Cl_Eleve.champ.classe, TrombinoCommun.Cl_Eleve.champ.AUCUN, TrombinoCommun.Cl_Eleve.champ.AUCUN)
             Dim eleve As TrombinoCommun.Cl_Eleve
             ' One pupil with a particule is enough to ask the question, so the loop stops at the
             ' first match.
             For Each eleve In eleves_classe
                 If Not String.IsNullOrEmpty(eleve.particule) Then
-                    option_enfant = True
+                    faut_traiter_particules = True
                     Exit For
                 End If
             Next
-            If option_enfant Then
+            If faut_traiter_particules Then
                 Dim f_particule As TrombinoCommun.Form_MsgBox
                 f_particule = New TrombinoCommun.Form_MsgBox("Certains élèves ont des noms à particule. Où souhaitez-vous placer la particule ?", "Particules", "Avant le nom de famille", "Après le nom de famille", "Ne pas utiliser la particule")
                 ' The third button, or closing the box, leaves both options False, so the
@@ -47,7 +47,7 @@ Partial Public Class Form_principale
             End If
             dlg_repertoire_photos.Description = "Sélectionnez le répertoire où copier l'export pour le labo"
             If dlg_repertoire_photos.ShowDialog = Windows.Forms.DialogResult.OK Then
-                Dim path_temp As String = dlg_repertoire_photos.SelectedPath
+                Dim repertoire As String = dlg_repertoire_photos.SelectedPath
 
                 frm_export_permanent = New TrombinoCommun.Form_exporter_photos(Me, TrombinoCommun.Cl_Commun.infos_application)
 
@@ -72,7 +72,7 @@ Partial Public Class Form_principale
                         ' prefix empty and the export goes on without it.
                         If reader.FieldCount >= 5 Then
                             If Not String.IsNullOrEmpty(reader.Item("code").ToString) Then
-                                particule_avant = reader.Item("code").ToString & "-"
+                                code_ecole = reader.Item("code").ToString & "-"
                             End If
                         End If
                     End If
@@ -83,9 +83,9 @@ Partial Public Class Form_principale
                 ' With "before" chosen, the pattern is "[est_frere_soeur][classe]-[particule]
                 ' [Nom] [Prenom]". With neither option it is "[est_frere_soeur][classe]-[Nom]
                 ' [Prenom]".
-                frm_export_permanent.exporter_photos_format("[est_frere_soeur][classe]-" & IIf(option_particule_avant, "[particule] ", String.Empty) & "[Nom] " & IIf(option_particule_apres, "[particule] ", String.Empty) & "[Prenom]", path_temp & "\" & particule_avant & "EXPORT-LABO", True, "", "", False, True)
+                frm_export_permanent.exporter_photos_format("[est_frere_soeur][classe]-" & IIf(option_particule_avant, "[particule] ", String.Empty) & "[Nom] " & IIf(option_particule_apres, "[particule] ", String.Empty) & "[Prenom]", repertoire & "\" & code_ecole & "EXPORT-LABO", True, "", "", False, True)
                 Dim path_base_eleve_labo As String
-                path_base_eleve_labo = path_temp & "\" & particule_avant & "COPIE-TROMBINO"
+                path_base_eleve_labo = repertoire & "\" & code_ecole & "COPIE-TROMBINO"
                 If Not Directory.Exists(path_base_eleve_labo) Then Directory.CreateDirectory(path_base_eleve_labo)
                 ' repertoire_photos is appended with no separator, so it must carry its own
                 ' leading separator to land inside the copy folder.
@@ -413,15 +413,15 @@ Partial Public Class Form_principale
             appliquer_patches_chargement_bdd_eleve()
             Dim liste_photos As ArrayList
             liste_photos = TrombinoCommun.Cl_Fonctions.get_fichiers_images_dans_repertoire(TrombinoCommun.Cl_InfosApplication.repertoire_en_cours & TrombinoCommun.Cl_Commun.repertoire_photos, False)
-            Dim liste_photos_a_renommer As ArrayList
-            liste_photos_a_renommer = TrombinoCommun.Cl_Fonctions.get_fichiers_images_dans_repertoire_filtre(TrombinoCommun.Cl_InfosApplication.repertoire_en_cours & TrombinoCommun.Cl_Commun.repertoire_photos, "*-*", False)
+            Dim liste_photos_renommees As ArrayList
+            liste_photos_renommees = TrombinoCommun.Cl_Fonctions.get_fichiers_images_dans_repertoire_filtre(TrombinoCommun.Cl_InfosApplication.repertoire_en_cours & TrombinoCommun.Cl_Commun.repertoire_photos, "*-*", False)
             ' The count test only skips the loop when every photo already has a '-'. A file counts
             ' as already renamed when its full path is found in the filtered list.
-            If liste_photos_a_renommer.Count < liste_photos.Count Then
+            If liste_photos_renommees.Count < liste_photos.Count Then
                 Dim photos_concernes As ArrayList
                 photos_concernes = New ArrayList
                 For Each photo_a_renommer As IO.FileInfo In liste_photos
-                    If liste_photos_a_renommer.IndexOf(photo_a_renommer.FullName) < 0 Then
+                    If liste_photos_renommees.IndexOf(photo_a_renommer.FullName) < 0 Then
                         photos_concernes.Add(photo_a_renommer)
                     End If
 

@@ -248,7 +248,7 @@ Partial Public Class Form_principale
                                                 nb_essais = nb_essais - 1
                                             End While
                                             nb_essais = 10
-                                            While nb_essais > 0 And Cl_Fonctions.EstfichierVerouille(fichier_photo)
+                                            While nb_essais > 0 And Cl_Fonctions.EstFichierVerrouille(fichier_photo)
                                                 Thread.Sleep(100)
                                                 fichier_photo.Refresh()
                                                 nb_essais = nb_essais - 1

@@ -1,7 +1,7 @@
 Public Class Form_raccourcis_clavier
     Private click_gauche As Boolean
 
-    Private Sub Form_stats_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Form_raccourcis_clavier_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         charger_formulaire()
     End Sub
 
@@ -9,7 +9,7 @@ Public Class Form_raccourcis_clavier
         fermer()
     End Sub
 
-    Private Sub Form_stats_KeyPress(sender As Object, e As KeyPressEventArgs) Handles MyBase.KeyPress
+    Private Sub Form_raccourcis_clavier_KeyPress(sender As Object, e As KeyPressEventArgs) Handles MyBase.KeyPress
         touches_raccourci(e)
     End Sub
 

@@ -37,7 +37,7 @@ Public Class Form_renommer
 
 #Region " Code généré par le Concepteur Windows Form "
 
-    Private Sub Form_modifier_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Form_renommer_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         charger_formulaire()
     End Sub
 
@@ -116,7 +116,7 @@ Public Class Form_renommer
 
         Dim resultSQL As OleDbDataReader
         Dim requeteSQL As String
-        Dim nombre_classes As Integer
+        Dim nombre_eleves As Integer
         Dim renommage_ok As Boolean
         Dim nouvelle_classe As String
 
@@ -144,7 +144,7 @@ Public Class Form_renommer
                 renommage_ok = True
 
                 'Regarde s'il existe déjà des élèves dans la classe saisie
-                requeteSQL = "SELECT COUNT(*) as nb_classes " & _
+                requeteSQL = "SELECT COUNT(*) as nb_eleves " & _
                              "FROM eleves " & _
                              "WHERE classe = '" & nouvelle_classe.Replace("'", "''") & "';"
 
@@ -158,16 +158,15 @@ Public Class Form_renommer
                 If resultSQL.Read Then
 
                     'Recupére le nombre d'élèves dans la classe à renommer
-                    nombre_classes = Integer.Parse(resultSQL("nb_classes").ToString)
+                    nombre_eleves = Integer.Parse(resultSQL("nb_eleves").ToString)
 
-                    'Vérifie que le nombre de classes n'est pas nul
-                    If nombre_classes > 0 Then
+                    'Vérifie que le nombre d'élèves n'est pas nul
+                    If nombre_eleves > 0 Then
 
                         'Variable pour autoriser la création de la classe ou non
                         'Déclaration de classe dans la boite de dialogue si le résultat est nul 
                         Dim msgbox_classes As New Form_MsgBox(Cl_Commun.langue.get_texte("RenommerClasseDejaExistante"), Cl_Commun.langue.get_texte("RenommerClasseDejaExistanteTitre"), Cl_Commun.langue.get_texte("valeurNon"), Cl_Commun.langue.get_texte("valeurOui"), "")
                         'Bouton cliqué
-                        'Verifica qual botao clicado, correspond a opçao da variable
                         If msgbox_classes.boutonClick = Form_MsgBox.bouton1 Then
 
                             'S'il n'y a pas création, la classe ne peut pas être crée

@@ -24,9 +24,9 @@ Public Partial Class Form_trombinoscope_general
     frm_principale = frm_principale_param
   End Sub 'New
 
-  Private Sub Form_modifier_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+  Private Sub Form_trombinoscope_general_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
     charger_formulaire()
-  End Sub 'Form_modifier_Load
+  End Sub 'Form_trombinoscope_general_Load
 
   Private Sub btn_generer_Click(sender As Object, e As EventArgs) Handles btn_generer.evenement_click
     generer_trombinoscope()

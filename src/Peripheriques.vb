@@ -29,7 +29,7 @@ Public Class Peripheriques
     ''' <summary>
     ''' Indique si un périphérique MTP est connecté
     ''' </summary>
-    Public Function APreipheriqueConnecte() As Boolean
+    Public Function APeripheriqueConnecte() As Boolean
         Return Cl_Commun.wpd_command IsNot Nothing AndAlso Cl_Commun.wpd_command.IsOpened()
     End Function
 

@@ -272,7 +272,7 @@ Namespace Global.TrombinoCommun
         ''' <summary>
         ''' Indique si un fichier est encore ouvert par un autre programme (en cours d'écriture)
         ''' </summary>
-        Public Shared Function EstfichierVerouille(ByVal fichier As IO.FileInfo) As Boolean
+        Public Shared Function EstFichierVerrouille(ByVal fichier As IO.FileInfo) As Boolean
             Try
                 Using flux As IO.FileStream = fichier.Open(IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None)
                 End Using
