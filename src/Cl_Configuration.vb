@@ -359,8 +359,7 @@ Public Class Cl_Configuration
             fichier.WriteLine("SON_QUAND_CHANGE_ELEVE_AUTO=" & CStr(IIf(Cl_Commun.jouer_son_quand_change_eleve_auto, "1", "0")))
 
             ' export_formats_personnalises must not be Nothing here.
-            Dim export_formats_personalises = String.Join("|", TrombinoCommun.Cl_Commun.export_formats_personnalises.ToArray())
-            fichier.WriteLine("EXPORT_FORMATS_PERSONNALISES=" & export_formats_personalises)
+            fichier.WriteLine("EXPORT_FORMATS_PERSONNALISES=" & String.Join("|", TrombinoCommun.Cl_Commun.export_formats_personnalises.ToArray()))
 
             fichier.WriteLine("AFFICHER_HISTOGRAMME=" & CStr(IIf(Cl_Commun.afficher_histogramme, "1", "0")))
 
