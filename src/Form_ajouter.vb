@@ -73,10 +73,10 @@ Public Class Form_ajouter
     ''' Echap ferme la fenêtre, Entrée enregistre
     ''' </summary>
     Private Sub touches_raccourci(ByVal sender As Object, ByVal e As KeyPressEventArgs)
-        If Asc(e.KeyChar) = 27 Then
+        If Asc(e.KeyChar) = Keys.Escape Then
             e.Handled = True
             Me.Close()
-        ElseIf Asc(e.KeyChar) = 13 Then
+        ElseIf Asc(e.KeyChar) = Keys.Enter Then
             e.Handled = True
             ajouter_eleve()
         End If

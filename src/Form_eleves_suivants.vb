@@ -139,7 +139,7 @@ Public Class Form_eleves_suivants
                         lbl_eleves_suivants.Text &= eleve_courant.nom & IIf(Not String.IsNullOrEmpty(eleve_courant.particule), " (" & eleve_courant.particule & ")", String.Empty) & ", " & eleve_courant.prenom & IIf(eleve_courant.est_frere_soeur, " (frère/soeur)", String.Empty)
                         ' Line break between names only, never after the last one.
                         If i < (frm_principale.get_objet_lst_eleves.SelectedIndex + nb_eleves_a_afficher) Then
-                            lbl_eleves_suivants.Text &= Chr(13) & Chr(10)
+                            lbl_eleves_suivants.Text &= vbCrLf
                         End If
                     Next
                     ' After the loop, i is the index just past the last name shown. If it is still

@@ -100,8 +100,7 @@ Public Class Form_histogramme
     Private Sub touches_raccourci(ByVal touche As System.Windows.Forms.KeyPressEventArgs)
 
         Try
-            ' 27 is Escape.
-            If Asc(touche.KeyChar) = 27 Then
+            If Asc(touche.KeyChar) = Keys.Escape Then
                 touche.Handled = True
                 fermer()
             End If

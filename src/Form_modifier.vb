@@ -239,13 +239,13 @@ Public Class Form_modifier
 
     Private Sub touches_raccourci(ByVal touche As KeyPressEventArgs)
         Try
-            ' 27 is Escape and closes the form. 13 is Enter and saves. Handled stops the control
-            ' from processing the key further.
-            If Asc(touche.KeyChar) = 27 Then
+            ' Escape closes the form. Enter saves. Handled stops the control from processing the
+            ' key further.
+            If Asc(touche.KeyChar) = Keys.Escape Then
                 touche.Handled = True
 
                 annuler()
-            ElseIf Asc(touche.KeyChar) = 13 Then
+            ElseIf Asc(touche.KeyChar) = Keys.Enter Then
                 touche.Handled = True
 
                 modifier_eleve()

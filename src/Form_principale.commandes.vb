@@ -305,25 +305,20 @@ Partial Public Class Form_principale
 
     Private Sub touches_raccourci(ByVal touche As KeyEventArgs)
         Try
-            If touche.KeyValue = 33 Then
-                '33 = PAGE UP
+            If touche.KeyValue = Keys.PageUp Then
                 touche.Handled = True
                 selectionner_eleve_precedent()
-            ElseIf touche.KeyValue = 34 Or touche.KeyValue = 13 Then
-                '34 = PAGE DOWN
-                '13 = enter
+            ElseIf touche.KeyValue = Keys.PageDown Or touche.KeyValue = Keys.Enter Then
                 touche.Handled = True
                 selectionner_eleve_suivant()
-            ElseIf touche.KeyValue = 117 Then
-                '117 = F6
+            ElseIf touche.KeyValue = Keys.F6 Then
                 touche.Handled = True
-            ElseIf touche.KeyValue = 119 Then
-                '119 = F8
+            ElseIf touche.KeyValue = Keys.F8 Then
                 touche.Handled = True
                 ' F8 replaces all of the selected pupil's photos with the absent photo.
                 placer_photo_eleve_absent()
-            ElseIf touche.KeyValue = 112 Then
-                '112 = F1 (le HelpProvider de Mono n'ouvre pas le fichier d'aide)
+            ElseIf touche.KeyValue = Keys.F1 Then
+                'le HelpProvider de Mono n'ouvre pas le fichier d'aide
                 touche.Handled = True
                 ouvrir_aide()
             End If
@@ -334,22 +329,20 @@ Partial Public Class Form_principale
 
     Private Sub touches_raccourci_lst_eleves(ByVal touche As KeyEventArgs)
         Try
-            ' 46 = Delete, 8 = Backspace. Both remove every photo of the selected pupil.
+            ' Delete and Backspace both remove every photo of the selected pupil.
             ' SuppressKeyPress stops the key from also reaching the combo.
-            If touche.KeyValue = 46 Then
+            If touche.KeyValue = Keys.Delete Then
                 ' Called with the default argument, so the deletion runs on a separate thread.
                 supprimer_toutes_photos_eleve()
                 touche.Handled = True
                 touche.SuppressKeyPress = True
-            ElseIf touche.KeyValue = 8 Then
+            ElseIf touche.KeyValue = Keys.Back Then
                 supprimer_toutes_photos_eleve()
                 touche.Handled = True
                 touche.SuppressKeyPress = True
-                '37 = flèche gauche
-            ElseIf touche.KeyValue = 37 Then
+            ElseIf touche.KeyValue = Keys.Left Then
                 touche.Handled = True
-                '39 = flèche droite
-            ElseIf touche.KeyValue = 39 Then
+            ElseIf touche.KeyValue = Keys.Right Then
                 touche.Handled = True
             End If
         Catch ex As Exception

@@ -395,9 +395,8 @@ Partial Public Class Form_principale
                     ' IIf evaluates both branches, which is harmless here because both are plain
                     ' strings.
                     reponse = MsgBox(langue.get_texte("surSupprimerEleve") & " " & eleve.nom & " " & eleve.prenom & " (" & IIf(eleve.est_frere_soeur, "de type Frère/Soeur", String.Empty) & ") ?", MsgBoxStyle.YesNo, langue.get_texte("confirmationDeSuppression"))
-                    ' 6 is the value of MsgBoxResult.Yes, so only a Yes answer deletes; No leaves
-                    ' the pupil and its photos untouched.
-                    If reponse = 6 Then
+                    ' Only a Yes answer deletes; No leaves the pupil and its photos untouched.
+                    If reponse = MsgBoxResult.Yes Then
 
                         ' The index is logged before the list is reloaded, while it still points
                         ' to the deleted pupil.

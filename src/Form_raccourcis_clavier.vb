@@ -101,7 +101,7 @@ Public Class Form_raccourcis_clavier
             If Asc(touche.KeyChar) = Keys.Escape Then
                 touche.Handled = True
                 fermer()
-            ElseIf Asc(touche.KeyChar) = 13 Then
+            ElseIf Asc(touche.KeyChar) = Keys.Enter Then
                 touche.Handled = True
                 fermer()
             End If

@@ -52,11 +52,11 @@ Public Class Form_stats
 
     Private Sub touches_raccourci(ByVal touche As KeyPressEventArgs)
         Try
-            ' Both Escape and Enter (13) close the window.
+            ' Both Escape and Enter close the window.
             If Asc(touche.KeyChar) = Keys.Escape Then
                 touche.Handled = True
                 fermer()
-            ElseIf Asc(touche.KeyChar) = 13 Then
+            ElseIf Asc(touche.KeyChar) = Keys.Enter Then
                 touche.Handled = True
                 fermer()
             End If

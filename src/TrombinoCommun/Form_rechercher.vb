@@ -71,10 +71,10 @@ Namespace Global.TrombinoCommun
         ''' Echap ferme la fenêtre.
         ''' </summary>
         Private Sub touches_raccourci(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles txt_recherche.KeyPress, lst_resultats.KeyPress
-            If Asc(e.KeyChar) = 27 Then
+            If Asc(e.KeyChar) = Keys.Escape Then
                 e.Handled = True
                 Me.Close()
-            ElseIf Asc(e.KeyChar) = 13 Then
+            ElseIf Asc(e.KeyChar) = Keys.Enter Then
                 e.Handled = True
                 If sender Is txt_recherche Then afficher_resultats() Else btn_selectionner_Click(sender, e)
             End If
