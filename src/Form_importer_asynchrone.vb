@@ -281,7 +281,7 @@ Public Class Form_importer_asynchrone
     Private Sub afficher_etape(ByVal numero_etape As Integer)
 
         Try
-            Dim affiche_etape1 As Boolean = IIf(numero_etape = 1, True, False)
+            Dim affiche_etape1 As Boolean = (numero_etape = 1)
 
             'Affichage
             pnl_etape1.Visible = affiche_etape1

@@ -20,7 +20,7 @@ Partial Public Class Form_principale
     Public Sub callback_appareil_photo_wpd(ByVal eventCode As Object, ByVal eventValue As Object)
         Dim thread_afficher_attente As Thread = Nothing
         Try
-            Logger.info(Me.Name, "callback_appareil_photo_wpd", CStr("eventValue : " & eventValue), Logger.TypeLog.normal)
+            Logger.info(Me.Name, "callback_appareil_photo_wpd", "eventValue : " & eventValue, Logger.TypeLog.normal)
             Dim code_evenement As UShort = CUShort(eventCode)
             Dim valeur_evenement As UInteger = CUInt(eventValue)
             Select Case code_evenement
@@ -209,7 +209,7 @@ Partial Public Class Form_principale
                                 ' several appear in the same poll.
                                 For i = photos_actuelles.Count - 1 To 0 Step -1
                                     nom_photo = CType(photos_actuelles(i), FileInfo).FullName
-                                    If Array.IndexOf(CType(noms_photos.ToArray(), Array), CObj(nom_photo)) = -1 Then
+                                    If Array.IndexOf(noms_photos.ToArray(), nom_photo) = -1 Then
                                         fichier_photo = CType(photos_actuelles(i), FileInfo)
                                         image_trouvee = True
                                         Logger.info(Me.Name, "detecter_nouvelle_photo", "image_trouvee = True", Logger.TypeLog.normal)
@@ -425,7 +425,7 @@ Partial Public Class Form_principale
             Dim numero_photo As Integer = nb_photos + 1
             chemin_photo_destination = eleve.get_chemin_photo(TrombinoCommun.Cl_Commun.TypePhoto.grand, numero_photo)
             Logger.info(Me.Name, "recopier_une_photo_en_grand", "sauve: chemin_photo_destination = " & chemin_photo_destination, Logger.TypeLog.normal)
-            image_wia = CType(objetWIA.Transfer("{00000000-0000-0000-0000-000000000000}"), WIA.ImageFile)
+            image_wia = CType(objetWIA.Transfer(), WIA.ImageFile)
             If File.Exists(chemin_photo_destination) Then File.Delete(chemin_photo_destination)
             image_wia.SaveFile(chemin_photo_destination)
             chemin_photo_reduit = eleve.get_chemin_photo(TrombinoCommun.Cl_Commun.TypePhoto.reduit, numero_photo)

@@ -36,7 +36,7 @@ Partial Public Class Form_principale
             xmlPiedDePage = get_xml_pied_de_page(largeur_page, hauteur_page)
 
             If est_trombinoscope_general = True Then
-                nom_classe_requete = "SELECT " + ControlChars.Quote + Cl_Eleve.toutes_les_classes.ToString + ControlChars.Quote + " as classe FROM (SELECT TOP 1 classe as laclasse FROM eleves) ORDER BY laclasse;"
+                nom_classe_requete = "SELECT " + ControlChars.Quote + Cl_Eleve.toutes_les_classes + ControlChars.Quote + " as classe FROM (SELECT TOP 1 classe as laclasse FROM eleves) ORDER BY laclasse;"
             Else
                 nom_classe_requete = "SELECT laclasse as classe FROM (SELECT DISTINCT classe as laclasse FROM eleves WHERE classe IN ("
                 If noms_classes.Count > 0 Then

@@ -185,7 +185,7 @@ Public Partial Class Form_trombinoscope_general
           noms_classes.Add(nom_classe)
         Next
         ' The two quality buttons share one panel, so when normal is not checked, reduced is.
-        est_qualite_normale = IIf(rbt_qualite_normale.Checked, True, False)
+        est_qualite_normale = rbt_qualite_normale.Checked
 
         Dim eleves As New Cl_Eleves
         Dim largeur_page As Integer
