@@ -168,11 +168,11 @@ Partial Public Class Form_principale
         Try
             If Cl_Commun.base_eleve Is Nothing Then
                 'aucune BDD chargee
-                Cl_Fonctions.affiche_information(Cl_Commun.langue.get_texte("aucuneBDDEleveSelectionnee"), "imprimer_calrovioscope_classes", Me.Name)
+                Cl_Fonctions.affiche_information(Cl_Commun.langue.get_texte("aucuneBDDEleveSelectionnee"), "imprimer_trombinoscope_classes", Me.Name)
             Else
                 If pnl_ouverture_liste.Visible = True Then
                     'panel déjà ouvert, fenêtre déjà lancée
-                    Cl_Fonctions.affiche_information(Cl_Commun.langue.get_texte("calrovioscopeDejaOuvert"), "imprimer_calrovioscope_classes", Me.Name)
+                    Cl_Fonctions.affiche_information(Cl_Commun.langue.get_texte("calrovioscopeDejaOuvert"), "imprimer_trombinoscope_classes", Me.Name)
                 Else
                     ' The visible panel is the guard against a second launch. On cancel it is
                     ' hidden again through cacher_lbl_ouverture_liste.
@@ -216,7 +216,7 @@ Partial Public Class Form_principale
                 End If
             End If
         Catch ex As Exception
-            Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("erreurPreparationAffichageCalrovioscope"), ex.Message, "imprimer_calrovioscope_classes", Me.Name, True)
+            Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("erreurPreparationAffichageCalrovioscope"), ex.Message, "imprimer_trombinoscope_classes", Me.Name, True)
         End Try
     End Sub
 
@@ -224,11 +224,11 @@ Partial Public Class Form_principale
         Try
             If Cl_Commun.base_eleve Is Nothing Then
                 'aucune BDD chargee
-                Cl_Fonctions.affiche_information(Cl_Commun.langue.get_texte("aucuneBDDEleveSelectionnee"), "imprimer_calrovioscope_classe", Me.Name)
+                Cl_Fonctions.affiche_information(Cl_Commun.langue.get_texte("aucuneBDDEleveSelectionnee"), "imprimer_trombinoscope_classe", Me.Name)
             Else
                 If pnl_ouverture_liste.Visible = True Then
                     'panel déjà ouvert, fenêtre déjà lancée
-                    Cl_Fonctions.affiche_information(Cl_Commun.langue.get_texte("calrovioscopeDejaOuvert"), "imprimer_calrovioscope_classe", Me.Name)
+                    Cl_Fonctions.affiche_information(Cl_Commun.langue.get_texte("calrovioscopeDejaOuvert"), "imprimer_trombinoscope_classe", Me.Name)
                 Else
                     pnl_ouverture_liste.Visible = True
                     pnl_ouverture_liste.BringToFront()
@@ -264,7 +264,7 @@ Partial Public Class Form_principale
         Catch ex As Exception
             ' The panel shown above is hidden again, so a later print is not refused.
             pnl_ouverture_liste.Visible = False
-            Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("erreurPreparationAffichageCalrovioscope"), ex.Message, "imprimer_calrovioscope_classe", Me.Name, True)
+            Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("erreurPreparationAffichageCalrovioscope"), ex.Message, "imprimer_trombinoscope_classe", Me.Name, True)
         End Try
     End Sub
 
@@ -272,20 +272,20 @@ Partial Public Class Form_principale
         Try
             If Cl_Commun.base_eleve Is Nothing Then
                 'aucune BDD chargee 
-                Cl_Fonctions.affiche_information(Cl_Commun.langue.get_texte("aucuneBDDEleveSelectionnee"), "imprimer_calrovioscope", Me.Name)
+                Cl_Fonctions.affiche_information(Cl_Commun.langue.get_texte("aucuneBDDEleveSelectionnee"), "imprimer_trombinoscope_global", Me.Name)
             Else
                 ' The whole-school window opens modally. It is refused while a class print started
                 ' from this form still has its panel showing.
                 If pnl_ouverture_liste.Visible = True Then
                     'panel déjà ouvert, fenêtre déjà lancée
-                    Cl_Fonctions.affiche_information(Cl_Commun.langue.get_texte("calrovioscopeDejaOuvert"), "imprimer_calrovioscope", Me.Name)
+                    Cl_Fonctions.affiche_information(Cl_Commun.langue.get_texte("calrovioscopeDejaOuvert"), "imprimer_trombinoscope_global", Me.Name)
                 Else
-                    Dim frm_calrovioscope_general As New Form_trombinoscope_general(Me)
-                    frm_calrovioscope_general.ShowDialog()
+                    Dim frm_trombinoscope_general As New Form_trombinoscope_general(Me)
+                    frm_trombinoscope_general.ShowDialog()
                 End If
             End If
         Catch ex As Exception
-            Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("erreurPreparationAffichageCalrovioscope"), ex.Message, "imprimer_calrovioscope_global", Me.Name, True)
+            Cl_Fonctions.affiche_erreur(Cl_Commun.langue.get_texte("erreurPreparationAffichageCalrovioscope"), ex.Message, "imprimer_trombinoscope_global", Me.Name, True)
         End Try
     End Sub
 
@@ -602,10 +602,10 @@ Partial Public Class Form_principale
 
                 ' The message appears only after a folder was chosen. Cancelling the folder dialog
                 ' ends the method silently.
-                Cl_Fonctions.affiche_information("Exportation terminée", "exporter_photos_obnonex_ecole", Me.Name)
+                Cl_Fonctions.affiche_information("Exportation terminée", "exporter_photos_image92_ecole", Me.Name)
             End If
         Catch ex As Exception
-            Cl_Fonctions.affiche_erreur("Erreur d'exportation des photos pour l'établissement scolaire", ex.Message, "exporter_photos_obnonex_ecole", Me.Name, True)
+            Cl_Fonctions.affiche_erreur("Erreur d'exportation des photos pour l'établissement scolaire", ex.Message, "exporter_photos_image92_ecole", Me.Name, True)
         End Try
     End Sub
 

@@ -60,7 +60,7 @@ Partial Public Class Form_principale
             ' This PictureBox acts as a button, so it shows a hand cursor.
             btn_eleves_suivants_nouvelle_fenetre.Cursor = Cursors.Hand
 
-            ' The Bitmap constructor throws when the file is missing. The check leaves the button
+            ' Reading the image throws when the file is missing. The check leaves the button
             ' without an image instead of aborting the whole load.
             If System.IO.File.Exists(Application.StartupPath & repertoire_images & nom_img_nouvelle_fenetre) Then
                 btn_eleves_suivants_nouvelle_fenetre.Image = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(Application.StartupPath & repertoire_images & nom_img_nouvelle_fenetre)))
